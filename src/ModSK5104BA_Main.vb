@@ -188,7 +188,10 @@ Module ModSK5104BA_Main
         gdtbTenpo = New DataTable
         gdtbsname = New DataTable
 
-        Application.Run(New mFrmSK5104B)
+        ' Under Mono a disabled form ignores Close, and a main form closed while a dialog is open
+        ' leaves Application.Run waiting; the hidden form is therefore enabled and run modally.
+        Dim frmMain As New mFrmSK5104B With {.Enabled = True}
+        frmMain.ShowDialog()
     End Sub
 
     ''' <summary>

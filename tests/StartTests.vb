@@ -1,0 +1,34 @@
+Imports System.Text
+
+''' <summary>
+''' J1 start, J2 the range dialog, J12 exit.
+''' </summary>
+Public Class StartTests
+
+    Private Shared ReadOnly SJIS As Encoding = Encoding.GetEncoding("Shift_JIS")
+
+    <Fact>
+    Public Sub Start_WritesDefinition_ShowsHeader_AndF1WritesSettingsBack()
+        Driver.Reset()
+        Dim strHead() As String = Nothing
+        Dim d As New Driver
+        d.On(Of Frm店舗選択)(Sub(f) Driver.Pick(f, 1)) _
+         .On(Of Frmプリント範囲)(Sub(f)
+                                 strHead = f.CntHP.mcntHP_NAME.ToArray()
+                                 glngIni担当者 = 0
+                                 f.glngIni担当者 = 42
+                                 gstrIniCSV_WRITE_PATHLast = "/tmp/last"
+                                 f.CntFP.cntFkey_Down_Chk(1)
+                             End Sub)
+        d.Run()
+        Assert.True(File.Exists(Path.Combine(Driver.AppPath, "INI", "SK5104B_SKUﾌｫﾛｰ分析移動B.xml")))
+        Assert.Equal("ＳＫＵ別ﾌｫﾛｰ分析(+配分) B", strHead(0))
+        Assert.Equal("サンプル衣料 本部", strHead(1))
+        Assert.StartsWith("Ver ", strHead(2))
+        Dim strIni = File.ReadAllText(Path.Combine(Driver.AppPath, "INI", "共通設定.xml"), SJIS)
+        Assert.Contains("<Xml担当者>00042</Xml担当者>", strIni)
+        Assert.Contains("<XmlCSV_WRITE_PATHLast>/tmp/last</XmlCSV_WRITE_PATHLast>", strIni)
+        Assert.Empty(d.Messages)
+    End Sub
+
+End Class
