@@ -10,7 +10,7 @@ Public Class Driver
     Public Shared ReadOnly AppPath As String = Application.StartupPath
     Private Shared ReadOnly SeedPath As String = Path.Combine(AppPath, "SEED")
 
-    Private ReadOnly mSteps As New Queue(Of Func(Of Form, Boolean))
+    Private ReadOnly mSteps As New Queue(Of KeyValuePair(Of Type, Action(Of Form)))
     Public ReadOnly Messages As New List(Of String)
     Public AnswerNo As Boolean
     Public TimedOut As Boolean
@@ -40,11 +40,7 @@ Public Class Driver
     ''' Adds a step for the next window of type T; it runs once such a window is on top.
     ''' </summary>
     Public Function [On](Of T As Form)(ByVal act As Action(Of T)) As Driver
-        mSteps.Enqueue(Function(f)
-                           If Not TypeOf f Is T Then Return False
-                           act(CType(f, T))
-                           Return True
-                       End Function)
+        mSteps.Enqueue(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) act(CType(f, T))))
         Return Me
     End Function
 
@@ -68,7 +64,6 @@ Public Class Driver
                                          Exit Sub
                                      End If
                                      Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible)
-                                     Console.Error.WriteLine("DBG " & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(x) x.GetType().Name & ":" & x.Visible)))
                                      If top Is Nothing Then Exit Sub
                                      If top.GetType().Name = "MessageBoxForm" Then
                                          Messages.Add(CStr(top.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(top)))
@@ -76,8 +71,16 @@ Public Class Driver
                                          Dim btn = top.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = want)
                                          If btn Is Nothing Then btn = top.Controls.OfType(Of Button).First()
                                          btn.PerformClick()
-                                     ElseIf mSteps.Count > 0 AndAlso mSteps.Peek()(top) Then
-                                         mSteps.Dequeue()
+                                     ElseIf mSteps.Count > 0 AndAlso TypeOf top Is Form AndAlso mSteps.Peek().Key.IsInstanceOfType(top) Then
+                                         ' Run outside the tick, so the dialogs the step opens are answered too.
+                                         Dim act = mSteps.Dequeue().Value
+                                         top.BeginInvoke(New Action(Sub()
+                                                                        Try
+                                                                            act(top)
+                                                                        Catch ex As Exception
+                                                                            If Failure Is Nothing Then Failure = ex
+                                                                        End Try
+                                                                    End Sub))
                                      End If
                                  Catch ex As Exception
                                      If Failure Is Nothing Then Failure = ex
