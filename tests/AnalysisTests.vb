@@ -63,4 +63,33 @@ Public Class AnalysisTests
         Assert.Equal({"A1002", "B2001", "C3001"}, Analyse(1, 3, 1, 1))
     End Sub
 
+    <Fact>
+    Public Sub Checks_StopTheRun_BeforeAnythingIsListed()
+        Driver.Reset()
+        Dim strFooter As String = ""
+        Dim d As New Driver
+        d.On(Of Frm店舗選択)(Sub(f) Driver.Pick(f)) _
+         .On(Of Frmプリント範囲)(Sub(f) f.CntFP.cntFkey_Down_Chk(12)) _
+         .On(Of Frm店舗選択)(Sub(f) Driver.Pick(f, 1)) _
+         .On(Of Frmプリント範囲)(Sub(f)
+                                 f.txtレポートFrom.Text = "0"
+                                 f.CntFP.cntFkey_Down_Chk(12)
+                             End Sub) _
+         .On(Of Frmプリント範囲)(Sub(f)
+                                 f.txtレポートFrom.Text = "5"
+                                 f.txt日付From.Text = "2025/01/10"
+                                 f.CntFP.cntFkey_Down_Chk(12)
+                             End Sub) _
+         .On(Of Frmプリント範囲)(Sub(f)
+                                 f.txt年月日From.Focus()
+                                 f.txt年月日From.Text = "2026/13/99"
+                                 f.CntFP.cntFkey_Down_Chk(12)
+                                 strFooter = f.CntFP.mcntFPstrMsg
+                                 f.CntFP.cntFkey_Down_Chk(1)
+                             End Sub)
+        d.Run()
+        Assert.Equal({"店舗が選択されていません。", "順位が入力されていません。", "該当するデータがありません。"}, d.Messages)
+        Assert.Equal("入力に誤りがあります。", strFooter)
+    End Sub
+
 End Class

@@ -13,6 +13,7 @@ Public Class Driver
     Private ReadOnly mSteps As New Queue(Of KeyValuePair(Of Type, Action(Of Form)))
     Public ReadOnly Messages As New List(Of String)
     Public AnswerNo As Boolean
+    Private ReadOnly mBusy As New List(Of Form)
     Public TimedOut As Boolean
     Public Failure As Exception
 
@@ -71,14 +72,18 @@ Public Class Driver
                                          Dim btn = top.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = want)
                                          If btn Is Nothing Then btn = top.Controls.OfType(Of Button).First()
                                          btn.PerformClick()
-                                     ElseIf mSteps.Count > 0 AndAlso TypeOf top Is Form AndAlso mSteps.Peek().Key.IsInstanceOfType(top) Then
-                                         ' Run outside the tick, so the dialogs the step opens are answered too.
+                                     ElseIf mSteps.Count > 0 AndAlso Not mBusy.Contains(top) AndAlso mSteps.Peek().Key.IsInstanceOfType(top) Then
+                                         ' Run outside the tick, so the dialogs the step opens are answered too; a
+                                         ' window whose step is still running takes no other step.
                                          Dim act = mSteps.Dequeue().Value
+                                         mBusy.Add(top)
                                          top.BeginInvoke(New Action(Sub()
                                                                         Try
                                                                             act(top)
                                                                         Catch ex As Exception
                                                                             If Failure Is Nothing Then Failure = ex
+                                                                        Finally
+                                                                            mBusy.Remove(top)
                                                                         End Try
                                                                     End Sub))
                                      End If
