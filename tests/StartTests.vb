@@ -31,4 +31,42 @@ Public Class StartTests
         Assert.Empty(d.Messages)
     End Sub
 
+    <Fact>
+    Public Sub UnreadableDefinition_GivesMessage90_AndCloses()
+        Driver.Reset()
+        File.WriteAllText(Path.Combine(Driver.AppPath, "INI", "SK5104B_SKUﾌｫﾛｰ分析移動B.xml"), "<broken", SJIS)
+        Dim d As New Driver
+        d.Run()
+        Assert.Equal({"画面定義ファイルが読めません。処理を終了します。"}, d.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub DepartmentPicker_OpensOnSecondFocus_AndFiltersTheRun()
+        Driver.Reset()
+        Dim strRows() As String = {}
+        Dim d As New Driver
+        d.On(Of Frm店舗選択)(Sub(f) Driver.Pick(f, 1, 2, 3)) _
+         .On(Of Frmプリント範囲)(Sub(f)
+                                 Dim btn = f.Controls.OfType(Of Button).Where(Function(b) b.Visible).ToList()
+                                 f.txtレポートFrom.Focus()
+                                 btn(1).Focus()
+                                 f.txtレポートFrom.Focus()
+                                 btn(1).Focus()
+                             End Sub) _
+         .On(Of Frm部門選択)(Sub(f) Driver.Pick(f, 20)) _
+         .On(Of Frmプリント範囲)(Sub(f)
+                                 f.txt日付From.Text = "2026/12/10"
+                                 f.CntFP.cntFkey_Down_Chk(12)
+                             End Sub) _
+         .On(Of Frm店間移動設定)(Sub(f)
+                                  strRows = gdtb品番.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("品番"))).ToArray()
+                                  f.CntFP.cntFkey_Down_Chk(1)
+                              End Sub) _
+         .On(Of Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番)(Sub(f) f.CntFP.cntFkey_Down_Chk(1)) _
+         .On(Of Frmプリント範囲)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.Run()
+        ' One row listed: the move screen opened by itself.
+        Assert.Equal({"B2001"}, strRows)
+    End Sub
+
 End Class
