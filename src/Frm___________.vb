@@ -953,12 +953,12 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
         Dim strKOSU As String
         Dim strKING As String
 
-        ' Every movement row adds to the 00 columns before its department line is checked.
+        ' Every movement row adds to the 00 (TTL) columns; a department without a line adds nowhere else.
         RowH("KOSU00") = CInt(RowH("KOSU00")) + intkosu
         RowH("KING00") = CInt(RowH("KING00")) + intKing
 
         intLine = Fnc配分部門_Check(intbumon)
-        If intLine > 24 Then Exit Sub
+        If intLine = 0 Or intLine > 24 Then Exit Sub
 
         strKOSU = "KOSU" & Format(intLine, "00")
         strKING = "KING" & Format(intLine, "00")

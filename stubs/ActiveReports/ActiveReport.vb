@@ -127,7 +127,8 @@ Namespace DataDynamics.ActiveReports
             lstBands.Add(bandFormat(secFoot, sngBottom))
 
             For i = 0 To lstPages.Count - 1
-                Document.Pages.Add(New Global.DataDynamics.ActiveReports.Document.Page(bmpPage(lstPages(i), i + 1, lstPages.Count)))
+                Dim lstTexts As New List(Of String)
+                Document.Pages.Add(New Global.DataDynamics.ActiveReports.Document.Page(bmpPage(lstPages(i), i + 1, lstPages.Count, lstTexts), lstTexts))
             Next
         End Sub
 
@@ -153,7 +154,7 @@ Namespace DataDynamics.ActiveReports
             Return band
         End Function
 
-        Private Function bmpPage(ByVal lstBands As List(Of udtBand), ByVal intPage As Integer, ByVal intPages As Integer) As Bitmap
+        Private Function bmpPage(ByVal lstBands As List(Of udtBand), ByVal intPage As Integer, ByVal intPages As Integer, ByVal lstTexts As List(Of String)) As Bitmap
             Dim bmp As New Bitmap(CInt(PageWidth / 25.4 * DPI), CInt(PageHeight / 25.4 * DPI))
             Dim k = DPI / 25.4F
             bmp.SetResolution(DPI, DPI)
@@ -173,6 +174,7 @@ Namespace DataDynamics.ActiveReports
                             Case "PageCount" : strText = intPages.ToString
                         End Select
                         kv.Key.Draw(g, k, Margin, band.Top, strText)
+                        If TypeOf kv.Key Is TextControl Then lstTexts.Add(strText)
                     Next
                 Next
             End Using

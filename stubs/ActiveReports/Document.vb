@@ -26,11 +26,13 @@ Namespace DataDynamics.ActiveReports.Document
         End Sub
     End Class
 
-    ''' <summary>One page image, kept as PNG bytes.</summary>
+    ''' <summary>One page image, kept as PNG bytes, and the texts drawn on it in drawing order.</summary>
     Public Class Page
         Friend mbytPng As Byte()
+        Public ReadOnly Property Texts As List(Of String)
 
-        Public Sub New(ByVal bmp As Bitmap)
+        Public Sub New(ByVal bmp As Bitmap, ByVal lstTexts As List(Of String))
+            Texts = lstTexts
             Using ms As New MemoryStream
                 bmp.Save(ms, Imaging.ImageFormat.Png)
                 mbytPng = ms.ToArray
