@@ -127,7 +127,7 @@ Public Class Driver
                                          rbn(intRbn1 - 1).Checked = True
                                          rbn(intRbn2 + 2).Checked = True
                                          rbn(intRbn3 + 5).Checked = True
-                                         f.BeginInvoke(Sub() f.CntFP.cntFkey_Down_Chk(12))
+                                         f.CntFP.cntFkey_Down_Chk(12)
                                      End Sub)
     End Function
 
