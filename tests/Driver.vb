@@ -10,7 +10,7 @@ Public Class Driver
     Public Shared ReadOnly AppPath As String = Application.StartupPath
     Private Shared ReadOnly SeedPath As String = Path.Combine(AppPath, "SEED")
 
-    Private ReadOnly mSteps As New Queue(Of Func(Of Form, Boolean))
+    Private ReadOnly mSteps As New Queue(Of KeyValuePair(Of Type, Action(Of Form)))
     Public ReadOnly Messages As New List(Of String)
     Public AnswerNo As Boolean
     Public TimedOut As Boolean
@@ -40,11 +40,7 @@ Public Class Driver
     ''' Adds a step for the next window of type T; it runs once such a window is on top.
     ''' </summary>
     Public Function [On](Of T As Form)(ByVal act As Action(Of T)) As Driver
-        mSteps.Enqueue(Function(f)
-                           If Not TypeOf f Is T Then Return False
-                           act(CType(f, T))
-                           Return True
-                       End Function)
+        mSteps.Enqueue(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) act(CType(f, T))))
         Return Me
     End Function
 
@@ -54,7 +50,7 @@ Public Class Driver
     Public Sub Run()
         Dim sw = Diagnostics.Stopwatch.StartNew()
         Dim tmr As New Timer With {.Interval = 50}
-        Dim blnBusy As Boolean
+        Dim blnBusy, blnPosted As Boolean
         AddHandler tmr.Tick, Sub()
                                  If blnBusy Then Exit Sub
                                  blnBusy = True
@@ -76,8 +72,18 @@ Public Class Driver
                                          Dim btn = top.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = want)
                                          If btn Is Nothing Then btn = top.Controls.OfType(Of Button).First()
                                          btn.PerformClick()
-                                     ElseIf mSteps.Count > 0 AndAlso mSteps.Peek()(top) Then
-                                         mSteps.Dequeue()
+                                     ElseIf Not blnPosted AndAlso mSteps.Count > 0 AndAlso mSteps.Peek().Key.IsInstanceOfType(top) Then
+                                         ' Posted, not run in the tick: Mono fires no tick inside a modal window a tick opens.
+                                         Dim act = mSteps.Dequeue().Value
+                                         blnPosted = True
+                                         top.BeginInvoke(New Action(Sub()
+                                                                        blnPosted = False
+                                                                        Try
+                                                                            act(top)
+                                                                        Catch ex As Exception
+                                                                            If Failure Is Nothing Then Failure = ex
+                                                                        End Try
+                                                                    End Sub))
                                      End If
                                  Catch ex As Exception
                                      If Failure Is Nothing Then Failure = ex

@@ -1,0 +1,86 @@
+''' <summary>
+''' J6 store-to-store screen, J7 move entry, J8 配分実行, J9 F11 配分確認.
+''' </summary>
+Public Class MoveTests
+
+    ''' <summary>
+    ''' Sets OUT or IN of one store in the move entry grid as a user's edit does.
+    ''' </summary>
+    Private Shared Sub Enter(ByVal f As Frm移動設定, ByVal intTenpo As Integer, ByVal strCol As String, ByVal objVal As Object)
+        For Each r As DataGridViewRow In f.dgv移動入力.Rows
+            If CInt(r.Cells("tenpo").Value) = intTenpo Then r.Cells(strCol).Value = objVal
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Opens the store-to-store screen of a product number from the list (a row click).
+    ''' </summary>
+    Private Shared Sub OpenProduct(ByVal d As Driver, ByVal strHinban As String)
+        d.On(Of Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番)(Sub(f)
+                                     Dim intRow = gdtb品番.Rows.IndexOf(gdtb品番.Select("品番 = '" & strHinban & "'")(0))
+                                     f.mrs明細.PerformCellClick(intRow, 0)
+                                 End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Clicks a store's cell of a colour/size group and confirms OUT/IN entries (store, OUT, IN).
+    ''' </summary>
+    Private Shared Sub Plan(ByVal d As Driver, ByVal intMRow As Integer, ByVal intColumn As Integer, ByVal ParamArray intMove()() As Integer)
+        d.On(Of Frm店間移動設定)(Sub(f) f.mrs明細.PerformCellClick(intMRow, intColumn))
+        d.On(Of Frm移動設定)(Sub(f)
+                              For Each m In intMove
+                                  Enter(f, m(0), "IdoOUT", m(1))
+                                  Enter(f, m(0), "IdoIN", m(2))
+                              Next
+                              f.cmdExec.PerformClick()
+                              f.cmdExit.PerformClick()
+                          End Sub)
+    End Sub
+
+    Private Shared Function Bunpai() As DataTable
+        Dim ds As New DataSet
+        ds.ReadXml(Path.Combine(Driver.AppPath, "DATA", "SK5104B_DB.xml"))
+        Return ds.Tables("BUNPAI")
+    End Function
+
+    <Fact>
+    Public Sub Move_Confirmed_Then配分実行_WritesOneSlipPerStorePair_AndMarksProduct()
+        Driver.Reset()
+        Dim d As New Driver
+        Dim strGrid As New List(Of String)
+        Dim strAfter As New List(Of String)
+        d.Analyse({1, 2, 3}, "2026/12/10", 10, 1, 1, 1)
+        OpenProduct(d, "A1001")
+        d.On(Of Frm店間移動設定)(Sub(f)
+                                 For r As Integer = 0 To 3
+                                     strGrid.Add(f.mrs明細.Item(r, "TITLE").Value & ":" & f.mrs明細.Item(r, "Z_01").Value & ":" & f.mrs明細.MRows(r).BackColor.Name)
+                                 Next
+                                 strGrid.Add(f.mrs明細.Template.ColumnHeaders(1, 0).Caption & "/" & f.mrs明細.Template.ColumnHeaders(6, 0).Caption & "/" & f.mrs明細.Template.ColumnHeaders(6, 1).Caption & "/" & f.mrs明細.Template.ColumnHeaders(3, 2).Caption)
+                             End Sub)
+        Plan(d, 1, 7, {1, 1, 0}, {3, 0, 1})
+        Plan(d, 1, 2, {1, 3, 0}, {2, 0, 1}, {3, 0, 2})
+        d.On(Of Frm店間移動設定)(Sub(f)
+                                 strAfter.Add(f.mrs明細.Item(1, "O_01").Value & "," & f.mrs明細.Item(3, "I_01").Value & "," & f.mrs明細.Item(1, "E_01").Value & "," & f.mrs明細.Item(0, "O_01").Value & "," & gdtb分配.Rows.Count)
+                                 f.CntFP.cntFkey_Down_Chk(12)
+                                 strAfter.Add(f.lblHaibun.Text & "," & gdtb分配.Rows.Count)
+                                 f.CntFP.cntFkey_Down_Chk(1)
+                             End Sub)
+        OpenProduct(d, "A1001")
+        d.On(Of Frm店間移動設定)(Sub(f)
+                                 strAfter.Add(f.lblHaibun.Text & "," & f.CntFP.mcntFPintF_FUNC(12))
+                                 f.CntFP.cntFkey_Down_Chk(1)
+                             End Sub)
+        d.On(Of Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番)(Sub(f)
+                                     strAfter.Add(f.mrs明細.MRows(gdtb品番.Rows.IndexOf(gdtb品番.Select("品番 = 'A1001'")(0))).BackColor.Name)
+                                     f.CntFP.cntFkey_Down_Chk(1)
+                                 End Sub)
+        d.On(Of Frmプリント範囲)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.Run()
+        Assert.Equal({"TTL:9:PaleGreen", "本店:3:Cyan", "駅前店:4:0", "郊外店:2:0", "ホワイト/ブラック/Ｌ/移動出"}, strGrid)
+        Assert.Equal({"3,2,0,3,3", "配分処理済み,0", "配分実行済み,False", "Wheat"}, strAfter)
+        Assert.Equal({"配分データを作成します。よろしいですか？"}, d.Messages)
+        Dim strRec = Bunpai().Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r("KAISYA"), r("BFLAG"), r("TENPO"), r("OUTTENPO"), r("DENP"), r("GYO"), r("HINBAN"), r("COLONO"), r("SIZENO"), r("JAN"), r("KOSU"), r("PGMID")))
+        Assert.Equal({"1,3,1,2,1,1,A1001,1,1,1011,1,SK5104B", "1,3,1,3,2,1,A1001,2,2,1022,1,SK5104B", "1,3,1,3,2,2,A1001,1,1,1011,2,SK5104B"}, strRec)
+    End Sub
+
+End Class
