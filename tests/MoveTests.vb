@@ -4,11 +4,16 @@
 Public Class MoveTests
 
     ''' <summary>
-    ''' Sets OUT or IN of one store in the move entry grid as a user's edit does.
+    ''' Types OUT or IN of one store into the move entry grid as a user does.
     ''' </summary>
     Private Shared Sub Enter(ByVal f As Frm移動設定, ByVal intTenpo As Integer, ByVal strCol As String, ByVal objVal As Object)
         For Each r As DataGridViewRow In f.dgv移動入力.Rows
-            If CInt(r.Cells("tenpo").Value) = intTenpo Then r.Cells(strCol).Value = objVal
+            If CInt(r.Cells("tenpo").Value) = intTenpo Then
+                f.dgv移動入力.CurrentCell = r.Cells(strCol)
+                f.dgv移動入力.BeginEdit(True)
+                f.dgv移動入力.EditingControl.Text = CStr(objVal)
+                f.dgv移動入力.EndEdit()
+            End If
         Next
     End Sub
 
@@ -81,6 +86,41 @@ Public Class MoveTests
         Assert.Equal({"配分データを作成します。よろしいですか？"}, d.Messages)
         Dim strRec = Bunpai().Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r("KAISYA"), r("BFLAG"), r("TENPO"), r("OUTTENPO"), r("DENP"), r("GYO"), r("HINBAN"), r("COLONO"), r("SIZENO"), r("JAN"), r("KOSU"), r("PGMID")))
         Assert.Equal({"1,3,1,2,1,1,A1001,1,1,1011,1,SK5104B", "1,3,1,3,2,1,A1001,2,2,1022,1,SK5104B", "1,3,1,3,2,2,A1001,1,1,1011,2,SK5104B"}, strRec)
+    End Sub
+
+    <Fact>
+    Public Sub MoveEntry_Totals_Warnings_RefusedConfirm_Undo_Reset()
+        Driver.Reset()
+        Dim d As New Driver
+        Dim strState As New List(Of String)
+        Dim fncState = Function(f As Frm移動設定) f.lblOUT.Text & "," & f.lblIN.Text & "," & f.lblSA.Text & "," & f.cmd訂正.Visible & "," & gdtb分配.Rows.Count & "," &
+                           String.Join(" ", gdtb移動入力.Rows.Cast(Of DataRow).Select(Function(r) r("TENPO") & ":" & r("OUT") & ":" & r("IN") & ":" & r("END")))
+        d.Analyse({1, 2, 3}, "2026/12/10", 10, 1, 1, 1)
+        OpenProduct(d, "A1001")
+        d.On(Of Frm店間移動設定)(Sub(f) f.mrs明細.PerformCellClick(2, 1))
+        d.On(Of Frm移動設定)(Sub(f)
+                              strState.Add(f.lblHinban.Text & "," & f.lblSyohn.Text & "," & f.lblColor.Text & "," & f.lblSize.Text)
+                              Enter(f, 2, "IdoOUT", 5)
+                              strState.Add(fncState(f))
+                              f.cmdExec.PerformClick()
+                              Enter(f, 2, "IdoOUT", "x")
+                              Enter(f, 2, "IdoOUT", 5)
+                              Enter(f, 1, "IdoIN", 2)
+                              Enter(f, 3, "IdoIN", 3)
+                              strState.Add(fncState(f) & "," & f.lblSA.ForeColor.Name)
+                              f.cmd訂正.PerformClick()
+                              strState.Add(fncState(f) & "," & f.lblSA.ForeColor.Name)
+                              f.cmdCancel.PerformClick()
+                              strState.Add(fncState(f))
+                              f.cmdExit.PerformClick()
+                          End Sub)
+        d.On(Of Frm店間移動設定)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.On(Of Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.On(Of Frmプリント範囲)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.Run()
+        Assert.Equal({"A1001,1011,ホワイト,Ｍ", "5,0,-5,True,0,2:5:0:-1 1:0:0:3 3:0:0:2", "5,5,0,True,0,2:5:0:-1 1:0:2:5 3:0:3:5,Black",
+                      "5,2,-3,True,0,2:5:0:-1 1:0:2:5 3:0:0:2,Red", "0,0,0,False,0,2:0:0:4 1:0:0:3 3:0:0:2"}, strState)
+        Assert.Equal({"在庫数量がマイナスになりました。", "移動出と移動入に差異があります。" & vbCrLf & vbCrLf & "移動の確定ができません。", "移動数量を入力してください。", "在庫数量がマイナスになりました。"}, d.Messages)
     End Sub
 
 End Class
