@@ -445,11 +445,8 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
                         rowA2(strZAI) = CInt(rowA2(strZAI)) + intEND
                         rowA2(strHAIBUN) = CInt(rowA2(strHAIBUN)) + intHAIBUN
 
-                        ' The amount is the running quantity times the unit price of the row just
-                        ' read, not a sum of amounts. For example, stock 3 then 2 more at price
-                        ' 100 gives ZAIKIN 500, even if the first row had another price.
-                        rowA2(strZAIKIN) = CInt(rowA2(strZAI)) * intTANKA
-                        rowA2(strHAIKIN) = CInt(rowA2(strHAIBUN)) * intTANKA
+                        rowA2(strZAIKIN) = CInt(rowA2(strZAIKIN)) + intEND * intTANKA
+                        rowA2(strHAIKIN) = CInt(rowA2(strHAIKIN)) + intHAIBUN * intTANKA
                     End If
 
                     ' The total row shares the per-store columns of the product just written. Its
@@ -473,10 +470,8 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
                         rowA2(strZAI) = CInt(rowA2(strZAI)) + intEND
                         rowA2(strHAIBUN) = CInt(rowA2(strHAIBUN)) + intHAIBUN
 
-                        ' The total row follows the same rule: its amount is the whole running
-                        ' quantity times the latest row's unit price.
-                        rowA2(strZAIKIN) = CInt(rowA2(strZAI)) * intTANKA
-                        rowA2(strHAIKIN) = CInt(rowA2(strHAIBUN)) * intTANKA
+                        rowA2(strZAIKIN) = CInt(rowA2(strZAIKIN)) + intEND * intTANKA
+                        rowA2(strHAIKIN) = CInt(rowA2(strHAIKIN)) + intHAIBUN * intTANKA
                     End If
                 End If
 

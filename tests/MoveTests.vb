@@ -123,4 +123,62 @@ Public Class MoveTests
         Assert.Equal({"在庫数量がマイナスになりました。", "移動出と移動入に差異があります。" & vbCrLf & vbCrLf & "移動の確定ができません。", "移動数量を入力してください。", "在庫数量がマイナスになりました。"}, d.Messages)
     End Sub
 
+    <Fact>
+    Public Sub Reset_ClearsProductMoves_Then配分実行_HasNothingPending()
+        Driver.Reset()
+        Dim d As New Driver
+        Dim strState As String = ""
+        d.Analyse({1, 2, 3}, "2026/12/10", 10, 1, 1, 1)
+        OpenProduct(d, "A1001")
+        Plan(d, 1, 1, {1, 2, 0}, {3, 0, 2})
+        d.On(Of Frm店間移動設定)(Sub(f)
+                                 strState = f.mrs明細.Item(1, "O_01").Value & "," & gdtb分配.Rows.Count
+                                 f.CntFP.cntFkey_Down_Chk(3)
+                                 strState &= "," & f.mrs明細.Item(1, "O_01").Value & "," & f.mrs明細.Item(3, "E_01").Value & "," & gdtb分配.Rows.Count &
+                                     "," & gdtb移動.Select("HINBAN = 'A1001' AND (OUT <> 0 OR [IN] <> 0)").Length
+                                 f.CntFP.cntFkey_Down_Chk(12)
+                                 strState &= "," & f.lblHaibun.Text
+                                 f.CntFP.cntFkey_Down_Chk(1)
+                             End Sub)
+        d.On(Of Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.On(Of Frmプリント範囲)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.Run()
+        Assert.Equal("2,1,0,2,0,0,", strState)
+        Assert.Equal({"配分データーはありませんでした。"}, d.Messages)
+        Assert.Equal(0, Bunpai().Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub F11_ShowsAllocatedQuantitiesAndAmountsPerStore_AndTotalsPerDepartment()
+        Driver.Reset()
+        Dim d As New Driver
+        Dim strGrid As New List(Of String)
+        d.On(Of Frm店舗選択)(Sub(f) Driver.Pick(f, 1, 2, 3))
+        d.On(Of Frmプリント範囲)(Sub(f)
+                                 f.Sub部門自由選択()
+                                 f.Sub店舗自由選択()
+                             End Sub)
+        d.On(Of Frm部門選択)(Sub(f) Driver.Pick(f, 10, 20))
+        d.Analyse({1, 2, 3}, "2026/12/10", 10, 1, 1, 1)
+        OpenProduct(d, "A1001")
+        Plan(d, 1, 1, {1, 3, 0}, {2, 0, 1}, {3, 0, 2})
+        d.On(Of Frm店間移動設定)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.On(Of Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番)(Sub(f) f.CntFP.cntFkey_Down_Chk(11))
+        d.On(Of Frm在庫確認)(Sub(f)
+                              For r As Integer = 0 To f.mrs在庫.MRows.Count - 1
+                                  strGrid.Add(String.Join(";", {"HINBAN", "HAIBUN001", "HAIKIN001", "HAIBUN002", "HAIKIN002", "HAIBUN003", "HAIKIN003"}.Select(Function(k) f.mrs在庫(r, k).Value)))
+                              Next
+                              strGrid.Add(f.mrs在庫.Template.ColumnHeaders(2, 0).Caption & "/" & f.mrs在庫.Template.ColumnHeaders(2, 2).Caption)
+                              For Each r As DataRow In gdtb配分確認.Rows
+                                  strGrid.Add(String.Join(",", r("CD"), r("NM"), r("KOSU00"), r("KING00"), r("KOSU01"), r("KING01"), r("KOSU02"), r("KING02")))
+                              Next
+                              f.CntFP.cntFkey_Down_Chk(1)
+                          End Sub)
+        d.On(Of Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.On(Of Frmプリント範囲)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.Run()
+        Assert.Equal({"            TTL;-3;-11,700;1;3,900;2;7,800", "A1001;-3;-11,700;1;3,900;2;7,800", "B2001;0;0;0;0;0;0", "駅前店/配分金額",
+                      "0,TTL,0,0,0,0,0,0", "1,本店,-3,-11700,-3,-11700,0,0", "2,駅前店,1,3900,1,3900,0,0", "3,郊外店,2,7800,2,7800,0,0"}, strGrid)
+    End Sub
+
 End Class
