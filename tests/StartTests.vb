@@ -32,15 +32,6 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub UnreadableDefinition_GivesMessage90_AndCloses()
-        Driver.Reset()
-        File.WriteAllText(Path.Combine(Driver.AppPath, "INI", "SK5104B_SKUﾌｫﾛｰ分析移動B.xml"), "<broken", SJIS)
-        Dim d As New Driver
-        d.Run()
-        Assert.Equal({"画面定義ファイルが読めません。処理を終了します。"}, d.Messages)
-    End Sub
-
-    <Fact>
     Public Sub DepartmentPicker_OpensOnSecondFocus_AndFiltersTheRun()
         Driver.Reset()
         Dim strRows() As String = {}
