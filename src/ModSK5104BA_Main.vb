@@ -191,7 +191,14 @@ Module ModSK5104BA_Main
         ' Under Mono a disabled form ignores Close, and a main form closed while a dialog is open
         ' leaves Application.Run waiting; the hidden form is therefore enabled and run modally.
         Dim frmMain As New mFrmSK5104B With {.Enabled = True}
-        frmMain.ShowDialog()
+        Dim blnClosed As Boolean
+        AddHandler frmMain.FormClosed, Sub() blnClosed = True
+        Try
+            frmMain.ShowDialog()
+        Catch ex As NullReferenceException When blnClosed
+            ' Mono raises Shown even for a form closed in its Load (an unreadable screen definition),
+            ' when the shared instances are already released: the start ends there, as on Windows.
+        End Try
     End Sub
 
     ''' <summary>
