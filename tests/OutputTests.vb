@@ -9,6 +9,13 @@ Public Class OutputTests
     Private Shared ReadOnly SJIS As Encoding = Encoding.GetEncoding("Shift_JIS")
     Private Shared ReadOnly OutDir As String = Path.Combine(Path.GetTempPath(), "SK5104B_OUT")
 
+    ''' <summary>
+    ''' Days in stock as the list counts them: from the first purchase to today, both counted.
+    ''' </summary>
+    Private Shared Function Days(ByVal strFirst As String) As String
+        Return CStr((Today - CDate(strFirst)).Days + 1)
+    End Function
+
     Private Shared Sub Clean()
         Driver.Reset()
         If Directory.Exists(OutDir) Then Directory.Delete(OutDir, True)
@@ -88,9 +95,9 @@ Public Class OutputTests
         Assert.Equal({Path.Combine(OutDir, "out.csv")}, Directory.GetFiles(OutDir))
         Assert.Equal({"SKUフォロー分析(SK5104B)", "", "",
                       "アイテム,ブランド,品番,商品名,上代,仕入数,売上数,在庫数,在庫日数,粗利率,",
-                      "トップス,メーカーA,A1001,ニットセーター,7900,120,6,44,76,50.1,",
-                      "トップス,メーカーB,A1002,カーディガン,4900,120,8,44,62,51.0,",
-                      "ボトムス,メーカーA,B2001,デニムパンツ,6900,120,1,40,106,52.2,"}, File.ReadAllLines(Path.Combine(OutDir, "out.csv"), SJIS))
+                      "トップス,メーカーA,A1001,ニットセーター,7900,120,6,44," & Days("2026/10/01") & ",50.1,",
+                      "トップス,メーカーB,A1002,カーディガン,4900,120,8,44," & Days("2026/10/15") & ",51.0,",
+                      "ボトムス,メーカーA,B2001,デニムパンツ,6900,120,1,40," & Days("2026/09/01") & ",52.2,"}, File.ReadAllLines(Path.Combine(OutDir, "out.csv"), SJIS))
         Assert.Contains("<XmlCSV_WRITE_PATHLast>" & OutDir & "</XmlCSV_WRITE_PATHLast>", File.ReadAllText(Path.Combine(Driver.AppPath, "INI", "共通設定.xml"), SJIS))
         Assert.Empty(d.Messages)
     End Sub
@@ -109,9 +116,9 @@ Public Class OutputTests
         Assert.Equal("SKUフォロー分析|PGMID|～|SEQ|SK5104B|Ver 1.0.0.0|1|1|1|/|頁|店舗|シーズン|本店、駅前店、郊外店|0|9999|" &
                      "表示順|売上期間|順位|ベスト／売上額|週|999位まで表示|店頭投入日|0000/00/00|9999/99/99|～|基準日|2026/12/10|" &
                      "アイテム|ブランド|品番|商品名|上代|仕入数|売数|在庫数|在庫日数|粗利率|" &
-                     "76|メーカーA|A1001|ニットセーター|7,900|120|6|44|50.1|トップス|" &
-                     "62|メーカーB|A1002|カーディガン|4,900|120|8|44|51.0|トップス|" &
-                     "106|メーカーA|B2001|デニムパンツ|6,900|120|1|40|52.2|ボトムス", Texts(doc(0)))
+                     Days("2026/10/01") & "|メーカーA|A1001|ニットセーター|7,900|120|6|44|50.1|トップス|" &
+                     Days("2026/10/15") & "|メーカーB|A1002|カーディガン|4,900|120|8|44|51.0|トップス|" &
+                     Days("2026/09/01") & "|メーカーA|B2001|デニムパンツ|6,900|120|1|40|52.2|ボトムス", Texts(doc(0)))
         AssertPrinted(doc(0), strMsg, d)
     End Sub
 
