@@ -96,6 +96,9 @@ Public Class Driver
         tmr.Start()
         ModSK5104BA_Main.Main()
         tmr.Stop()
+        ' The dialogs the run left are finalized here, not in the middle of the next run.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         tmr.Dispose()
         If Failure IsNot Nothing Then Throw New Exception("step failed", Failure)
         Assert.False(TimedOut, "the program did not end; steps left: " & mSteps.Count)
