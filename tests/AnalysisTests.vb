@@ -92,4 +92,25 @@ Public Class AnalysisTests
         Assert.Equal("入力に誤りがあります。", strFooter)
     End Sub
 
+    <Fact>
+    Public Sub SecondAnalysis_InOneRun_ListsItsOwnResult()
+        Driver.Reset()
+        Dim strLists As New List(Of String)
+        Dim d As New Driver
+        Dim keep As Action(Of Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番) = Sub(f)
+                       strLists.Add(String.Join(";", Enumerable.Range(0, f.mrs明細.MRows.Count).Select(Function(i) f.mrs明細(i, "品番").Value & "," & f.mrs明細(i, "売上数").Value)))
+                       f.CntFP.cntFkey_Down_Chk(1)
+                   End Sub
+        d.Analyse({1, 2, 3}, "2026/12/10", 999, 1, 1, 1).On(keep)
+        d.On(Of Frmプリント範囲)(Sub(f)
+                                 f.rbn2_2.Checked = True
+                                 f.CntFP.cntFkey_Down_Chk(12)
+                             End Sub) _
+         .On(keep) _
+         .On(Of Frmプリント範囲)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.Run()
+        ' Day: 12/10 only; week: A1002's 8 pieces on 12/07 and 12/08 as well.
+        Assert.Equal({"A1001,6;B2001,1", "A1001,6;A1002,8;B2001,1"}, strLists)
+    End Sub
+
 End Class

@@ -103,7 +103,7 @@ Public Class Frm集計明細
         lblMsg.Text = "データを集計しています。"
         subGet()
         mblnCancelReq = False
-        Me.Close()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub subGet()

@@ -362,6 +362,11 @@ Namespace GrapeCity.Win.ElTabelle
     ''' <summary>Key actions are kept; the DataGridView moves on Enter by itself.</summary>
     Public Class Shortcuts
         Inherits Dictionary(Of Keys, MKeyAction())
+
+        ''' <summary>Adding a key again replaces its actions.</summary>
+        Public Shadows Sub Add(ByVal key As Keys, ByVal aryAction() As MKeyAction)
+            Me(key) = aryAction
+        End Sub
     End Class
 
     Public Class MClickEventArgs
