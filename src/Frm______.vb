@@ -191,8 +191,8 @@ Public Class Frm店間移動設定
                 End If
 
             Case F実行
-                ' This count covers the pending rows of every product, not only this one.
-                If gdtb分配.Rows.Count = 0 Then
+                ' Only this product's pending rows count.
+                If Not gdtb分配.Rows.Cast(Of DataRow).Any(Function(r) mstrHINBAN = CStr(r.Item("HINBAN"))) Then
                     MsgBox("配分データーはありませんでした。")
                 Else
                     gobjCommDB.FncGET_MSG(157, F配分印字)
@@ -240,9 +240,10 @@ Public Class Frm店間移動設定
         intOLDATEN = 0
         intGYO = 0
 
-        ' Every row in gdtb分配 is saved here, whatever its HINBAN.
+        ' Only this product's rows are saved; the others stay pending for their own screen.
         For intRow As Integer = 0 To gdtb分配.Rows.Count - 1
             drow分配 = gdtb分配.Rows(intRow)
+            If mstrHINBAN <> CStr(drow分配.Item("HINBAN")) Then Continue For
 
             intTENPO = drow分配.Item("TENPO")
             intATEN = drow分配.Item("ATEN")

@@ -149,6 +149,34 @@ Public Class MoveTests
     End Sub
 
     <Fact>
+    Public Sub 配分実行_WritesOnlyItsOwnProductsMoves_EachOnce()
+        Driver.Reset()
+        Dim d As New Driver
+        Dim strAfter As New List(Of String)
+        d.Analyse({1, 2, 3}, "2026/12/10", 10, 1, 1, 1)
+        OpenProduct(d, "B2001")
+        Plan(d, 1, 1, {1, 1, 0}, {3, 0, 1})
+        d.On(Of Frm店間移動設定)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        OpenProduct(d, "A1001")
+        Plan(d, 1, 1, {1, 1, 0}, {3, 0, 1})
+        Plan(d, 1, 7, {1, 1, 0}, {3, 0, 1})
+        For Each strHinban In {"A1001", "B2001"}
+            If strHinban = "B2001" Then OpenProduct(d, strHinban)
+            d.On(Of Frm店間移動設定)(Sub(f)
+                                     f.CntFP.cntFkey_Down_Chk(12)
+                                     strAfter.Add(f.lblHaibun.Text & "," & gdtb分配.Rows.Count)
+                                     f.CntFP.cntFkey_Down_Chk(1)
+                                 End Sub)
+        Next
+        d.On(Of Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.On(Of Frmプリント範囲)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
+        d.Run()
+        Assert.Equal({"配分処理済み,1", "配分処理済み,0"}, strAfter)
+        Dim strRec = Bunpai().Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r("TENPO"), r("OUTTENPO"), r("DENP"), r("GYO"), r("HINBAN"), r("JAN"), r("KOSU")))
+        Assert.Equal({"1,3,1,1,A1001,1011,1", "1,3,1,2,A1001,1022,1", "1,3,2,1,B2001,3011,1"}, strRec.OrderBy(Function(s) s))
+    End Sub
+
+    <Fact>
     Public Sub F11_ShowsAllocatedQuantitiesAndAmountsPerStore_AndTotalsPerDepartment()
         Driver.Reset()
         Dim d As New Driver

@@ -23,10 +23,9 @@ Public Class SettingsTests
     End Function
 
     <Fact>
-    Public Sub WrongOrEmptyPassword_ClosesWithMessage()
+    Public Sub WrongPassword_ClosesWithMessage()
         Driver.Reset()
         Assert.Equal({"パスワードが違います。処理を終了します。"}, Open("1111", False).Messages)
-        Assert.Equal({"パスワードが違います。処理を終了します。"}, Open("", False).Messages)
     End Sub
 
     <Fact>

@@ -11,16 +11,27 @@ Public Class StartTests
     Public Sub Start_WritesDefinition_ShowsHeader_AndF1WritesSettingsBack()
         Driver.Reset()
         Dim strHead() As String = Nothing
+        Dim strOperator As New List(Of String)
         Dim d As New Driver
         d.On(Of Frm店舗選択)(Sub(f) Driver.Pick(f, 1)) _
          .On(Of Frmプリント範囲)(Sub(f)
                                  strHead = f.CntHP.mcntHP_NAME.ToArray()
-                                 glngIni担当者 = 0
-                                 f.glngIni担当者 = 42
+                                 For i As Integer = 1 To 2
+                                     f.CntFP.cntFkey_Down_Chk(13)
+                                     strOperator.Add(f.CntHP.mcntHP_NAME(7) & " " & f.CntHP.mcntHP_NAME(8))
+                                 Next
                                  gstrIniCSV_WRITE_PATHLast = "/tmp/last"
                                  f.CntFP.cntFkey_Down_Chk(1)
                              End Sub)
+        ' Shift+F1: the operator code; a non-numeric one keeps it.
+        For Each strCode In {"42", "4x"}
+            d.On(Of Frm担当者入力)(Sub(f)
+                                     f.txt担当者.Text = strCode
+                                     CType(f.AcceptButton, Button).PerformClick()
+                                 End Sub)
+        Next
         d.Run()
+        Assert.Equal({"担当者: 00042", "担当者: 00042"}, strOperator)
         Assert.True(File.Exists(Path.Combine(Driver.AppPath, "INI", "SK5104B_SKUﾌｫﾛｰ分析移動B.xml")))
         Assert.Equal("ＳＫＵ別ﾌｫﾛｰ分析(+配分) B", strHead(0))
         Assert.Equal("サンプル衣料 本部", strHead(1))

@@ -254,12 +254,25 @@ Public Class Frmプリント範囲
     ''' <summary>Checks the box being typed in first, so mblnERR_On is current when the program runs.</summary>
     Private Sub subOut(ByVal intKey As Integer)
         If intKey < 1 Or intKey > 24 OrElse Not Fkey(intKey) Then Exit Sub
+        If intKey = 13 Then sub担当者_Set()
         Dim txt As NnsTextBox.NnsTextBox = TryCast(ActiveControl, NnsTextBox.NnsTextBox)
         If txt IsNot Nothing Then
             txt.NnsCheck()
             subErr_Set(txt)
         End If
         RaiseEvent Frmプリント範囲_Out(intKey)
+    End Sub
+
+    ''' <summary>Shift+F1: takes the operator code into glngIni担当者 and the header; an empty or non-numeric entry keeps the one it had.</summary>
+    Private Sub sub担当者_Set()
+        Dim lng担当者 As Long
+        Using frm As New Frm担当者入力
+            If frm.ShowDialog(Me) <> DialogResult.OK OrElse
+               Not Long.TryParse(frm.txt担当者.Text.Trim, Globalization.NumberStyles.None, Globalization.CultureInfo.InvariantCulture, lng担当者) Then Exit Sub
+        End Using
+        glngIni担当者 = lng担当者
+        CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
+        CntHP.mcntHP_Disp()
     End Sub
 
     ''' <summary>Applies Fkey to the panel's enabled keys.</summary>
