@@ -37,6 +37,13 @@ Namespace cntFkeyPanel
             mcntFP_Init()
         End Sub
 
+        ''' <summary>The panel lays out its own children from its size; scaling them too would scale them twice.</summary>
+        Protected Overrides ReadOnly Property ScaleChildren As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+
         Protected Overrides Sub OnResize(ByVal e As EventArgs)
             MyBase.OnResize(e)
             If mbtnKey(1) Is Nothing Then Exit Sub

@@ -21,6 +21,13 @@ Namespace cntHaedPanel
             mcntHP_Init()
         End Sub
 
+        ''' <summary>The panel lays out its own children from its size; scaling them too would scale them twice.</summary>
+        Protected Overrides ReadOnly Property ScaleChildren As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+
         Protected Overrides Sub OnResize(ByVal e As EventArgs)
             MyBase.OnResize(e)
             If mlblName Is Nothing Then Exit Sub
