@@ -160,14 +160,15 @@ Public Class MoveTests
         OpenProduct(d, "A1001")
         Plan(d, 1, 1, {1, 1, 0}, {3, 0, 1})
         Plan(d, 1, 7, {1, 1, 0}, {3, 0, 1})
-        For Each strHinban In {"A1001", "B2001"}
-            If strHinban = "B2001" Then OpenProduct(d, strHinban)
-            d.On(Of Frm店間移動設定)(Sub(f)
-                                     f.CntFP.cntFkey_Down_Chk(12)
-                                     strAfter.Add(f.lblHaibun.Text & "," & gdtb分配.Rows.Count)
-                                     f.CntFP.cntFkey_Down_Chk(1)
-                                 End Sub)
-        Next
+        ' 配分実行 on A1001's screen, still open, then on B2001's.
+        Dim act配分 As Action(Of Frm店間移動設定) = Sub(f)
+                                                      f.CntFP.cntFkey_Down_Chk(12)
+                                                      strAfter.Add(f.lblHaibun.Text & "," & gdtb分配.Rows.Count)
+                                                      f.CntFP.cntFkey_Down_Chk(1)
+                                                  End Sub
+        d.On(act配分)
+        OpenProduct(d, "B2001")
+        d.On(act配分)
         d.On(Of Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
         d.On(Of Frmプリント範囲)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
         d.Run()
