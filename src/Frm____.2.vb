@@ -179,11 +179,13 @@ Public Class Frm移動設定
             drw("OUT") = 0
             drw("IN") = 0
             drw("END") = CInt(drw("ZAIKO"))
+            dgv移動入力.Rows(co).Cells("ZAIKOE").Style.ForeColor = If(CInt(drw("END")) < 0, Color.Red, Color.Black)
 
         Next co
         lblOUT.Text = "0"
         lblIN.Text = "0"
         lblSA.Text = "0"
+        lblSA.ForeColor = Color.Black
 
         gint移動入力_Co = 0
         mdtb移動入力.Clear()
@@ -233,7 +235,9 @@ Public Class Frm移動設定
         ' RowIndex -1 is the header.
         If row >= 0 Then    '１行目から有効
             If IsDBNull(dgv移動入力.Rows(row).Cells(col).Value) Then
+                ' Writing 0 raises this event again, and that run does the rest, snapshot included.
                 dgv移動入力.Rows(row).Cells(col).Value = "0"
+                Exit Sub
             End If
 
             colInfo = dgv移動入力.Columns(col).DataPropertyName

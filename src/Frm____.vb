@@ -78,7 +78,7 @@ Public Class Frm在庫確認
     Select Case e.KeyCode
       Case Keys.F1 To Keys.F24
         ' Keys.F1 is 112, so subtracting 111 gives 1..24 for F1..F24. This calls the handler
-        ' directly rather than going through the panel; keys with no Case only change the cursor.
+        ' directly rather than going through the panel; keys with no Case do nothing.
         Call CntFP_cntFkey_Down((e.KeyCode - 111))
         System.Windows.Forms.Application.DoEvents()
     End Select
@@ -87,7 +87,8 @@ Public Class Frm在庫確認
 
 #Region " Fキー制御 "
   Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
-    ' Created on every key press, including 戻る, and used only by the case that is hit.
+    ' Created on every key press, including 戻る, used only by the case that is hit and
+    ' released after it.
     Dim frmPrint As New mFrmRptPrint配分確認
 
     Me.Cursor = Cursors.WaitCursor
@@ -102,6 +103,7 @@ Public Class Frm在庫確認
           ' direct print, 3 PDF).
           gintPrintType = 1
           Call frmPrint.ShowDialog()
+          frmPrint.Dispose()
           frmPrint = Nothing
         End If
 
@@ -117,6 +119,7 @@ Public Class Frm在庫確認
           Me.CntFP.Refresh()
           gintPrintType = 2
           Call frmPrint.ShowDialog()
+          frmPrint.Dispose()
           frmPrint = Nothing
           With gobjCommDB
             If .FncGET_MSG(25, 25) = True Then
@@ -140,6 +143,7 @@ Public Class Frm在庫確認
           If intRtn = 0 Then
             gintPrintType = 3
             Call frmPrint.ShowDialog()
+            frmPrint.Dispose()
             frmPrint = Nothing
           End If
         Else
@@ -148,6 +152,9 @@ Public Class Frm在庫確認
           CntFP.cntsubFP_Disp(F印刷)
         End If
     End Select
+    ' The print form of a key that did not show it is released here too.
+    If frmPrint IsNot Nothing Then frmPrint.Dispose()
+    Me.Cursor = Cursors.Default
 
   End Sub
 #End Region

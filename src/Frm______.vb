@@ -279,8 +279,11 @@ Public Class Frm店間移動設定
                 If .fnc分配_新規() = True Then
                 Else
                     blnReturn = False
-                    ' Stops at the first failed insert and returns False. Rows sent before it are
-                    ' not undone here, and the caller then keeps the pending rows.
+                    ' Stops at the first failed insert and returns False. This product's rows sent
+                    ' before it leave the pending table, so a retry sends only the rest.
+                    For intSent As Integer = intRow - 1 To 0 Step -1
+                        If mstrHINBAN = CStr(gdtb分配.Rows(intSent).Item("HINBAN")) Then gdtb分配.Rows.RemoveAt(intSent)
+                    Next
                     Exit For
                 End If
             End With
@@ -400,6 +403,9 @@ Public Class Frm店間移動設定
 
         lblHaibun.Text = "配分処理済み"
         mblnHaibun = True
+        ' As on opening a distributed product, F12 is turned off.
+        CntFP.mcntFPintF_FUNC(F実行) = False
+        CntFP.cntsubFP_Disp(1)
 
         gSelRow.Item("HAIBUN") = 1
 

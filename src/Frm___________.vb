@@ -191,6 +191,7 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
 
                     With New Frm在庫確認
                         .ShowDialog()
+                        .Dispose()
                     End With
 
             End Select
@@ -198,6 +199,8 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
             mrs明細.Focus()
             Cursor = Cursors.Default
             e = 0
+            ' The print form is released whether or not this key showed it.
+            .Dispose()
         End With
     End Sub
 #End Region

@@ -1448,7 +1448,7 @@ Public Class mFrmSK5104B
 
         ' gdtb商品 is trimmed the same way, so purchases, weekly sales and stock are only gathered
         ' for ranked products.
-        For intRowCount = intRowMax To 0 Step -1
+        For intRowCount = gdtb商品.Rows.Count - 1 To 0 Step -1
             ddrw_gdtb = gdtb商品.Rows(intRowCount)
 
             intKey(0) = CInt(ddrw_gdtb("BUMON"))                 ' 部門
@@ -2842,8 +2842,8 @@ Public Class mFrmSK5104B
     Private Function Fnc順位_input_Check() As Boolean
         Fnc順位_input_Check = True
         With gFrmプリント範囲
-            ' CLng throws on empty or non-numeric text, so the box must hold a number.
-            If CLng(.txtレポートFrom.Text) = 0 Then
+            ' Empty text, or text that does not start with a number, counts as 0 and gets the same message.
+            If Val(.txtレポートFrom.Text) = 0 Then
                 MsgBox("順位が入力されていません。")
                 .txtレポートFrom.SelectAll()
                 .txtレポートFrom.Focus()

@@ -44,7 +44,7 @@ Public Class OutputTests
                               End Sub)
         d.On(Of T)(Sub(f)
                        fncFP(f).cntFkey_Down_Chk(6)
-                       strMsg.Add(fncFP(f).mcntFPstrMsg)
+                       strMsg.Add(fncFP(f).mcntFPstrMsg & "|" & (f.Cursor = Cursors.Default))
                        f.BeginInvoke(Sub() fncFP(f).cntFkey_Down_Chk(7))
                    End Sub)
         Save(d, "out.pdf")
@@ -65,7 +65,8 @@ Public Class OutputTests
     ''' The footer messages of F6 and F7; the printed pages in the printer folder and the PDF file.
     ''' </summary>
     Private Shared Sub AssertPrinted(ByVal strMsg As List(Of String), ByVal d As Driver)
-        Assert.Equal({"印刷が終了しました。", "ＰＤＦ書出しが終了しました。"}, strMsg)
+        ' After F6 the form's cursor is back to the default.
+        Assert.Equal({"印刷が終了しました。|True", "ＰＤＦ書出しが終了しました。"}, strMsg)
         Assert.Empty(d.Messages)
         Assert.NotEmpty(Directory.GetFiles(Path.Combine(Driver.AppPath, "PRINTER", "DEFAULT"), "*.png"))
         Assert.True(File.Exists(Path.Combine(OutDir, "out.pdf")))
