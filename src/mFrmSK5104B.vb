@@ -547,9 +547,7 @@ Public Class mFrmSK5104B
             ' Runs inside mtrnOracle when one is set.
             mcmdMate.Transaction = mtrnOracle
 
-            Dim intRcnt As Integer
-
-            intRcnt = mcmdMate.ExecuteNonQuery()
+            mcmdMate.ExecuteNonQuery()
 
             FncSQL_write_Exec = True
 
@@ -781,8 +779,7 @@ Public Class mFrmSK5104B
     ''' four parts per button. Numeric parts become numbers through implicit conversion, which
     ''' throws on non-numeric text.
     ''' </summary>
-    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer = intI
+    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal i As Integer)
 
         gudtチェックボックス項目Data(i).mintFlag = strData(1)    'Flag
         gudtチェックボックス項目Data(i).mstrGbxNm = strData(2)    'Name
@@ -823,8 +820,7 @@ Public Class mFrmSK5104B
 
     End Sub
 
-    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer = intI
+    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal i As Integer)
 
         gudtラジオボックス項目Data(i).mintFlag = strData(1)    'Flag
         gudtラジオボックス項目Data(i).mstrGbxNm = strData(2)    'Name
@@ -868,8 +864,7 @@ Public Class mFrmSK5104B
     ''' Fills one screen item from its split entry. Index 16 keeps its range as text; every other
     ''' item converts it to a number.
     ''' </summary>
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer = intI
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal i As Integer)
 
         gudt項目Data(i).mstrName = strData(1)            'Name
         gudt項目Data(i).mintFlag = strData(2)            'Flag
@@ -890,7 +885,7 @@ Public Class mFrmSK5104B
             gudt項目Data(i).mintToTxtFlag = 0  'ToTextFlag
         End If
 
-        If intI = 16 Then
+        If i = 16 Then
             gudt項目Data(i).mstrInitFrom = strData(13)       'InitFrom
             gudt項目Data(i).mstrInitTo = strData(14).Trim    'InitTo
         Else
@@ -909,11 +904,7 @@ Public Class mFrmSK5104B
     ''' empty command line still gives one empty part, so slot 1 becomes empty.
     ''' </summary>
     Private Sub subＣｏｍｍａｎｄ項目定義変換処理(ByVal strData() As String)
-        Dim myLen As Integer
-
-        myLen = 0
-
-        For i As Integer = myLen To strData.GetUpperBound(0)
+        For i As Integer = 0 To strData.GetUpperBound(0)
 
             Select Case i
                 Case 0
@@ -935,8 +926,7 @@ Public Class mFrmSK5104B
     ''' <summary>
     ''' Takes parts 1 to 30; the default entries have exactly enough commas for that.
     ''' </summary>
-    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer = intI
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal i As Integer)
 
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm1 = strData(1)    'Name
         gudt帳票ヘッダー項目Data(i).mstrHeaderNm2 = strData(2)    'Name
@@ -1030,8 +1020,6 @@ Public Class mFrmSK5104B
 
         With gFrm集計明細
 
-            Dim strSQL_Where As String
-
             .subPara_new()
 
             .gintDataTableNo = 1
@@ -1062,8 +1050,6 @@ Public Class mFrmSK5104B
             '＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝＝
 
             .ShowDialog()
-
-            strSQL_Where = .mstrSQL_Where
 
             ' The count is taken even when the user cancels.
             mintSyohn_Co = .gudtOutTable_1.Rows.Count
@@ -1949,8 +1935,6 @@ Public Class mFrmSK5104B
 
     Private Sub subMain_UpDate(ByVal intType As Integer, ByVal RowFind As DataRow, ByVal dROW As DataRow)
 
-        Dim KeyFind(0) As Object
-
         Select Case intType
 
             Case 2  '売上データ
@@ -2273,7 +2257,7 @@ Public Class mFrmSK5104B
         gdtb移動入力.Columns("TENPO").DefaultValue = 0
         gdtb移動入力.PrimaryKey = dbkeys
 
-        dbkeys(0) = gdtb移動入力.Columns.Add("TNAME", GetType(String))
+        gdtb移動入力.Columns.Add("TNAME", GetType(String))
         gdtb移動入力.Columns("TNAME").DefaultValue = ""
 
         gdtb移動入力.Columns.Add("URIAGE", GetType(Decimal))
@@ -2295,7 +2279,7 @@ Public Class mFrmSK5104B
         dbkeys2(1) = mdtb移動入力.Columns.Add("TENPO", GetType(Integer))
         mdtb移動入力.Columns("TENPO").DefaultValue = 0
         mdtb移動入力.PrimaryKey = dbkeys2
-        dbkeys(0) = mdtb移動入力.Columns.Add("TNAME", GetType(String))
+        mdtb移動入力.Columns.Add("TNAME", GetType(String))
         mdtb移動入力.Columns("TNAME").DefaultValue = ""
 
         mdtb移動入力.Columns.Add("URIAGE", GetType(Decimal))
@@ -2457,11 +2441,11 @@ Public Class mFrmSK5104B
                     gintS_Date = CInt(Replace(.txt日付From.Text, "/", ""))
                     gintE_Date = CInt(Replace(.txt日付From.Text, "/", ""))
                 Case 2
-                    gintS_Date = CInt(gobj日付管理.mintStart週日付)
-                    gintE_Date = CInt(gobj日付管理.mintEnd週日付)
+                    gintS_Date = gobj日付管理.mintStart週日付
+                    gintE_Date = gobj日付管理.mintEnd週日付
                 Case 3
-                    gintS_Date = CInt(gobj日付管理.mintStart月日付)
-                    gintE_Date = CInt(gobj日付管理.mintEnd月日付)
+                    gintS_Date = gobj日付管理.mintStart月日付
+                    gintE_Date = gobj日付管理.mintEnd月日付
 
             End Select
 
@@ -2623,7 +2607,7 @@ Public Class mFrmSK5104B
                 .CntFP.cntsubFP_Disp(5)
                 .CntFP.Refresh()
 
-                mdecRec_Cnt = CDec(gdtbMain.Rows.Count)
+                mdecRec_Cnt = gdtbMain.Rows.Count
                 ' With no ranked rows, message 15 is shown and the function returns False, so
                 ' nothing is displayed.
                 If mdecRec_Cnt = 0 Then
@@ -2663,8 +2647,6 @@ Public Class mFrmSK5104B
     ''' </summary>
     Private Sub sub表示実行()
 
-        Dim intX As Int64 = 0
-
         gFrmｱｲﾃﾑ別ﾍﾞｽﾄ品番.ShowDialog()
 
         '終了処理
@@ -2683,7 +2665,7 @@ Public Class mFrmSK5104B
     ''' Function keys: 17 opens settings, 1 exits and 12 runs the analysis.
     ''' </summary>
     Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
-        Dim objFrmSK5218B_SET As FrmSK5104BA_設定
+        Dim objFrmSK5104BA_設定 As FrmSK5104BA_設定
 
         ' --- 画面インスタンスの取得 ---
 
@@ -2699,9 +2681,9 @@ Public Class mFrmSK5104B
 
             Select Case e
                 Case 17
-                    objFrmSK5218B_SET = New FrmSK5104BA_設定
-                    objFrmSK5218B_SET.ShowDialog()
-                    objFrmSK5218B_SET = Nothing
+                    objFrmSK5104BA_設定 = New FrmSK5104BA_設定
+                    objFrmSK5104BA_設定.ShowDialog()
+                    objFrmSK5104BA_設定 = Nothing
                     .CntFP.cntsubFP_Disp(1)
 
 
@@ -2817,7 +2799,7 @@ Public Class mFrmSK5104B
     Private Function FncBUMON_選択_Check() As Boolean
         Dim intBumon_MAX As Integer
         Dim intTblCnt As Integer
-        Dim intTBL店CNT As Integer
+        Dim intTBL部門CNT As Integer
 
         FncBUMON_選択_Check = True
 
@@ -2826,11 +2808,11 @@ Public Class mFrmSK5104B
         If gudt項目Data(6).mintFlag <> 1 Then
 
 
-            intTBL店CNT = 0
+            intTBL部門CNT = 0
             For intTblCnt = 0 To intBumon_MAX - 1
 
                 If gFrmプリント範囲.gFrm部門選択.mudtBUMON_SET(intTblCnt).blnBSEL = True Then
-                    intTBL店CNT += 1
+                    intTBL部門CNT += 1
                 End If
             Next intTblCnt
 
