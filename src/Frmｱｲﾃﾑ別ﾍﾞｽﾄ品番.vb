@@ -57,39 +57,39 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
         ' フッター部のメッセージ
         CntFP.mcntFP_Init()
         CntFP.mcntFPintF_FUNC(0) = True
-        CntFP.mcntFPintF_FUNC(1) = True
+        CntFP.mcntFPintF_FUNC(F終了) = True
         'ファンクションキー表示（通常時）
-        CntFP.mcntFPstrL_NAME(1) = "F" & CStr(1)
-        CntFP.mcntFPstrB_NAME(1) = "戻る"
-        CntFP.mcntFPcolBColor(1) = Color.LightCoral
-        CntFP.mcntFPcolFColor(1) = Color.Black
+        CntFP.mcntFPstrL_NAME(F終了) = "F" & F終了
+        CntFP.mcntFPstrB_NAME(F終了) = "戻る"
+        CntFP.mcntFPcolBColor(F終了) = Color.LightCoral
+        CntFP.mcntFPcolFColor(F終了) = Color.Black
         ' F3 (中止) is shown but disabled on this screen.
-        CntFP.mcntFPintF_FUNC(3) = False
-        CntFP.mcntFPstrL_NAME(3) = "F" & CStr(3)
-        CntFP.mcntFPstrB_NAME(3) = "中止"
-        CntFP.mcntFPcolBColor(3) = Color.LightPink
-        CntFP.mcntFPcolFColor(3) = Color.Red
-        CntFP.mcntFPintF_FUNC(5) = True
-        CntFP.mcntFPstrL_NAME(5) = "F" & 5
-        CntFP.mcntFPstrB_NAME(5) = "印刷"
-        CntFP.mcntFPcolBColor(5) = ModSK5104BA_Main.gcolB表示
-        CntFP.mcntFPcolFColor(5) = ModSK5104BA_Main.gcolF表示
-        CntFP.mcntFPintF_FUNC(6) = True
-        CntFP.mcntFPstrL_NAME(6) = "F" & 6
-        CntFP.mcntFPstrB_NAME(6) = "即印刷"
-        CntFP.mcntFPcolBColor(6) = ModSK5104BA_Main.gcolB即印字
-        CntFP.mcntFPcolFColor(6) = ModSK5104BA_Main.gcolF即印字
-        CntFP.mcntFPintF_FUNC(7) = True
-        CntFP.mcntFPstrL_NAME(7) = "F" & 7
-        CntFP.mcntFPstrB_NAME(7) = "ＰＤＦ"
-        CntFP.mcntFPcolBColor(7) = ModSK5104BA_Main.gcolBＰＤＦ
-        CntFP.mcntFPcolFColor(7) = ModSK5104BA_Main.gcolFＰＤＦ
+        CntFP.mcntFPintF_FUNC(F中止) = False
+        CntFP.mcntFPstrL_NAME(F中止) = "F" & F中止
+        CntFP.mcntFPstrB_NAME(F中止) = "中止"
+        CntFP.mcntFPcolBColor(F中止) = Color.LightPink
+        CntFP.mcntFPcolFColor(F中止) = Color.Red
+        CntFP.mcntFPintF_FUNC(F印刷) = True
+        CntFP.mcntFPstrL_NAME(F印刷) = "F" & F印刷
+        CntFP.mcntFPstrB_NAME(F印刷) = "印刷"
+        CntFP.mcntFPcolBColor(F印刷) = ModSK5104BA_Main.gcolB表示
+        CntFP.mcntFPcolFColor(F印刷) = ModSK5104BA_Main.gcolF表示
+        CntFP.mcntFPintF_FUNC(F即印刷) = True
+        CntFP.mcntFPstrL_NAME(F即印刷) = "F" & F即印刷
+        CntFP.mcntFPstrB_NAME(F即印刷) = "即印刷"
+        CntFP.mcntFPcolBColor(F即印刷) = ModSK5104BA_Main.gcolB即印字
+        CntFP.mcntFPcolFColor(F即印刷) = ModSK5104BA_Main.gcolF即印字
+        CntFP.mcntFPintF_FUNC(FＰＤＦ) = True
+        CntFP.mcntFPstrL_NAME(FＰＤＦ) = "F" & FＰＤＦ
+        CntFP.mcntFPstrB_NAME(FＰＤＦ) = "ＰＤＦ"
+        CntFP.mcntFPcolBColor(FＰＤＦ) = ModSK5104BA_Main.gcolBＰＤＦ
+        CntFP.mcntFPcolFColor(FＰＤＦ) = ModSK5104BA_Main.gcolFＰＤＦ
 
-        CntFP.mcntFPintF_FUNC(8) = True
-        CntFP.mcntFPstrL_NAME(8) = "F" & 8
-        CntFP.mcntFPstrB_NAME(8) = "ＣＳＶ"
-        CntFP.mcntFPcolBColor(8) = ModSK5104BA_Main.gcolBＣＳＶ
-        CntFP.mcntFPcolFColor(8) = ModSK5104BA_Main.gcolFＣＳＶ
+        CntFP.mcntFPintF_FUNC(FＣＳＶ) = True
+        CntFP.mcntFPstrL_NAME(FＣＳＶ) = "F" & FＣＳＶ
+        CntFP.mcntFPstrB_NAME(FＣＳＶ) = "ＣＳＶ"
+        CntFP.mcntFPcolBColor(FＣＳＶ) = ModSK5104BA_Main.gcolBＣＳＶ
+        CntFP.mcntFPcolFColor(FＣＳＶ) = ModSK5104BA_Main.gcolFＣＳＶ
         ' The F11 key is labeled 配分確認 and runs the allocation check.
         CntFP.mcntFPintF_FUNC(F在庫確認) = True
         CntFP.mcntFPstrL_NAME(F在庫確認) = "F" & F在庫確認
@@ -121,8 +121,6 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
 #Region " ファンクションボタン処理 "
 
     Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
-        Dim Ret As Integer
-        Dim strCSV_Out_Msg As String
         With New mFrmRptPrintアイテム
             Cursor = Cursors.WaitCursor
             '押下されたファンクション毎の処理
@@ -166,8 +164,7 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
                         CntFP.cntsubFP_Disp(5)
 
                         ' The print form opens in PDF mode only when a file was chosen (status 0).
-                        Ret = subPDFアイテム_Out()
-                        If Ret = 0 Then
+                        If subPDFアイテム_Out() = 0 Then
                             gintPrintType = 3
                             .ShowDialog()
                         End If
@@ -204,7 +201,7 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
         End With
     End Sub
 #End Region
-    Private Sub mrs表1明細_CellClick(sender As Object, e As GrapeCity.Win.ElTabelle.MClickEventArgs) Handles mrs明細.CellClick
+    Private Sub mrs明細_CellClick(sender As Object, e As GrapeCity.Win.ElTabelle.MClickEventArgs) Handles mrs明細.CellClick
         Dim i As Integer
         Dim Row明細 As DataRow
 
@@ -231,8 +228,6 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
 
 
     Private Sub SubMrs明細_Init()
-        Dim intCnt As Integer
-
         mrs明細.ColumnHeaders.SetColumnWidth(0, 80)
         mrs明細.ColumnHeaders.SetColumnWidth(1, 150)
         mrs明細.ColumnHeaders.SetColumnWidth(2, 110)
@@ -314,14 +309,12 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
         gdtb在庫確認.Columns("HINBAN").DefaultValue = ""
         gdtb在庫確認.PrimaryKey = PK_KEY
 
-        Dim ROW商品 As DataRow
+        Dim ROW店舗 As DataRow
 
 
         For intCnt = 0 To gdtb店TENPO.Rows.Count - 1
 
-            Dim strTENPO As String
             Dim strURI As String
-            Dim strKIN As String
             Dim strZAI As String
             Dim strZAIKIN As String
             Dim strHAIBUN As String
@@ -330,18 +323,18 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
 
 
             '**個数
-            ROW商品 = gdtb店TENPO.Rows(intCnt)
+            ROW店舗 = gdtb店TENPO.Rows(intCnt)
 
 
             ' Only stores with NO above 0 get columns. The number is padded to three digits, so NO
             ' 7 gives URI007, ZAI007 and so on.
-            If CInt(ROW商品("NO")) > 0 Then
+            If CInt(ROW店舗("NO")) > 0 Then
                 '対象店舗
-                strURI = "URI" & Format(ROW商品("NO"), "000")
-                strZAI = "ZAI" & Format(ROW商品("NO"), "000")
-                strZAIKIN = "ZAIKIN" & Format(ROW商品("NO"), "000")
-                strHAIBUN = "HAIBUN" & Format(ROW商品("NO"), "000")
-                strHAIKIN = "HAIKIN" & Format(ROW商品("NO"), "000")
+                strURI = "URI" & Format(ROW店舗("NO"), "000")
+                strZAI = "ZAI" & Format(ROW店舗("NO"), "000")
+                strZAIKIN = "ZAIKIN" & Format(ROW店舗("NO"), "000")
+                strHAIBUN = "HAIBUN" & Format(ROW店舗("NO"), "000")
+                strHAIKIN = "HAIKIN" & Format(ROW店舗("NO"), "000")
 
                 gdtb在庫確認.Columns.Add(strURI, GetType(Integer))
                 gdtb在庫確認.Columns(strURI).DefaultValue = 0
@@ -378,14 +371,11 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
         Dim rowA As DataRow
         Dim rowA2 As DataRow
 
-        Dim ROW商品 As DataRow
-
         Dim TENPO(0) As Object
 
         Dim ROW_KEY(0) As Object
-        Dim strTENPO_NO As String
         Dim strURI As String
-        Dim strKIN As String
+        Dim strHINBAN As String
         Dim strZAI As String
         Dim strZAIKIN As String
         Dim strHAIBUN As String
@@ -400,7 +390,7 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
 
             rowA = gdtb移動.Rows(intCnt)
 
-            strKIN = CStr(rowA("HINBAN"))
+            strHINBAN = CStr(rowA("HINBAN"))
             intTENPO = CInt(rowA("TENPO"))
             int1W_KOSU = CInt(rowA("1W_KOSU"))          'おそらく
             intEND = CInt(rowA("END"))
@@ -431,11 +421,11 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
                     strHAIBUN = "HAIBUN" & Format(rowA2("NO"), "000")
                     strHAIKIN = "HAIKIN" & Format(rowA2("NO"), "000")
 
-                    ROW_KEY(0) = strKIN
+                    ROW_KEY(0) = strHINBAN
                     rowA2 = gdtb在庫確認.Rows.Find(ROW_KEY)
                     If rowA2 Is Nothing Then
                         rowA2 = gdtb在庫確認.NewRow
-                        rowA2("HINBAN") = strKIN
+                        rowA2("HINBAN") = strHINBAN
                         rowA2(strURI) = int1W_KOSU
                         rowA2(strZAI) = intEND
                         rowA2(strHAIBUN) = intHAIBUN
@@ -455,12 +445,12 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
                     ' The total row shares the per-store columns of the product just written. Its
                     ' key must be matched exactly, leading spaces included, wherever it is looked
                     ' up.
-                    strKIN = "            TTL"
-                    ROW_KEY(0) = strKIN
+                    strHINBAN = "            TTL"
+                    ROW_KEY(0) = strHINBAN
                     rowA2 = gdtb在庫確認.Rows.Find(ROW_KEY)
                     If rowA2 Is Nothing Then
                         rowA2 = gdtb在庫確認.NewRow
-                        rowA2("HINBAN") = strKIN
+                        rowA2("HINBAN") = strHINBAN
                         rowA2(strURI) = int1W_KOSU
                         rowA2(strZAI) = intEND
                         rowA2(strHAIBUN) = intHAIBUN
@@ -525,7 +515,6 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
 
     Private Sub subCSVアイテム書出処理()
         '共通
-        Dim strファイル名 As String
         Dim int書出し As Integer
         Dim strタイトル As String = ModSK5104BA_Main.gFrmｱｲﾃﾑ別ﾍﾞｽﾄ品番.CntHP.mcntHP_NAME(0)
 
@@ -556,8 +545,6 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
 
         Call gobjCommDB.pfcCSV_Write_Main()
 
-        '-- 出力ファイル名（フルパス）（返値）
-        strファイル名 = gobjCommDB.mstrCSV_Write_File_Name
         '-- ファイル存在（返値） 0:選択なし 1:OK 0以外:NG
         int書出し = gobjCommDB.mintCSV_Write_Status
         ' Status 0 goes on to write the file, 1 is the cancel choice, 2 is a file existence check
@@ -615,17 +602,13 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
         '機能説明 : ヘッダー部を書き出す （レイアウト処理は関数の外で行われている）
 
         Dim strWork As String
-        Dim blnRetValue As Boolean
-
-        Const mcszCrLf As String = vbCrLf
 
         fncCSV_Write_Head = True
 
         ' The header line carries its own CrLf.
-        strWork = Me.CntHP.mcntHP_NAME(0) & "(" & ModSK5104BA_Main.gstrPGMID & ")" & mcszCrLf
+        strWork = Me.CntHP.mcntHP_NAME(0) & "(" & ModSK5104BA_Main.gstrPGMID & ")" & vbCrLf
         'タイトル及び出力日付の書き出し
-        blnRetValue = gobjCommDB.pfcCSV_Write_Item(ModSK5104BA_Main.gstrPGMID, False, strWork)
-        If blnRetValue = False Then
+        If gobjCommDB.pfcCSV_Write_Item(ModSK5104BA_Main.gstrPGMID, False, strWork) = False Then
             fncCSV_Write_Head = False
             Exit Function
         End If
@@ -638,7 +621,6 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
         Dim strWork As String
         fncCSV_Write_Item = True
 
-        strWork = ""
         strWork = ""
         '-- アイテム別ベスト商品 出力項目名
         If ModSK5104BA_Main.gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strWork) Then
@@ -704,7 +686,6 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
     ''' Returns the file dialog status, with 0 meaning a file was chosen.
     ''' </summary>
     Private Function subPDFアイテム_Out() As Integer
-        Dim strファイル名 As String
         Dim int書出し As Integer
         Dim strタイトル As String = ModSK5104BA_Main.gFrmｱｲﾃﾑ別ﾍﾞｽﾄ品番.CntHP.mcntHP_NAME(0)
 
@@ -726,8 +707,6 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         Call gobjCommDB.pfcCSV_Write_Main()
 
-        '-- 出力ファイル名（フルパス）（返値）
-        strファイル名 = gobjCommDB.mstrCSV_Write_File_Name
         '-- ファイル存在（返値） 0:選択なし 1:OK 0以外:NG
         int書出し = gobjCommDB.mintCSV_Write_Status
         If int書出し = 0 Then
@@ -904,7 +883,7 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
         Dim intCnt As Integer
         Dim intBumon As Integer
         Dim intKING As Integer
-        Dim intSuouKOSU As Integer
+        Dim intKOSU As Integer
 
         Dim intTENPO As Integer
         Dim lngSYOHN As Long
@@ -920,10 +899,10 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
             lngSYOHN = CLng(ROW移動("SYOHN"))
 
             intBumon = CInt(ROW移動("BUMON"))
-            intSuouKOSU = CInt(ROW移動("IN")) - CInt(ROW移動("OUT"))
+            intKOSU = CInt(ROW移動("IN")) - CInt(ROW移動("OUT"))
             ' The allocation quantity is IN minus OUT, and the amount is that quantity times the
             ' unit price. For example, 5 in, 2 out and price 300 give quantity 3 and amount 900.
-            intKING = intSuouKOSU * FncSyohn_DKIN_Get(intTENPO, lngSYOHN)
+            intKING = intKOSU * FncSyohn_DKIN_Get(intTENPO, lngSYOHN)
 
             ROW_KEY(0) = intTENPO
             ' One row per store code. Later rows for the same store add into it.
@@ -933,12 +912,12 @@ Public Class Frmｱｲﾃﾑ別ﾍﾞｽﾄ品番
                 ROW配分確認 = gdtb配分確認.NewRow
                 ROW配分確認("CD") = intTENPO
                 ROW配分確認("NM") = gFnc店舗名称取得(intTENPO)
-                subdtb配分確認_Update(ROW配分確認, intBumon, intSuouKOSU, intKING)
+                subdtb配分確認_Update(ROW配分確認, intBumon, intKOSU, intKING)
                 gdtb配分確認.Rows.Add(ROW配分確認)
 
             Else
                 '加算
-                subdtb配分確認_Update(ROW配分確認, intBumon, intSuouKOSU, intKING)
+                subdtb配分確認_Update(ROW配分確認, intBumon, intKOSU, intKING)
 
             End If
         Next
