@@ -43,7 +43,7 @@ Public Class Frm店間移動設定
         '       ファンクションキー
         If e.KeyCode = Keys.ShiftKey Then
             CntFP.cntsubFP_Disp(2)
-        ElseIf e.KeyCode >= 112 And e.KeyCode <= 135 Then
+        ElseIf e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F24 Then
             CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
         End If
     End Sub
@@ -93,10 +93,10 @@ Public Class Frm店間移動設定
         CntFP.mcntFPintF_FUNC(0) = True
         CntFP.mcntFPintF_FUNC(F終了) = True
         'Ｆ１の設定 
-        CntFP.mcntFPstrL_NAME(1) = "F" & F終了
-        CntFP.mcntFPstrB_NAME(1) = "戻る"
-        CntFP.mcntFPcolBColor(1) = Color.LightCoral
-        CntFP.mcntFPcolFColor(1) = Color.Black
+        CntFP.mcntFPstrL_NAME(F終了) = "F" & F終了
+        CntFP.mcntFPstrB_NAME(F終了) = "戻る"
+        CntFP.mcntFPcolBColor(F終了) = Color.LightCoral
+        CntFP.mcntFPcolFColor(F終了) = Color.Black
         'Ｆ3の設定 
         CntFP.mcntFPintF_FUNC(F中止) = True
         CntFP.mcntFPstrL_NAME(F中止) = "F" & F中止
@@ -195,7 +195,7 @@ Public Class Frm店間移動設定
                 If Not gdtb分配.Rows.Cast(Of DataRow).Any(Function(r) mstrHINBAN = CStr(r.Item("HINBAN"))) Then
                     MsgBox("配分データーはありませんでした。")
                 Else
-                    gobjCommDB.FncGET_MSG(157, F配分印字)
+                    gobjCommDB.FncGET_MSG(157, 11)
                     If MsgBox(gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2, MsgBoxStyle.YesNo, "確認") = MsgBoxResult.Yes Then
                         If Fnc分配データ_Insert() = True Then
                             ' After a full save, only this product's pending rows are cleared, and
@@ -355,9 +355,7 @@ Public Class Frm店間移動設定
     End Sub
 
     Private Sub Sub移動先設定()
-        Dim frmC As New Frm移動設定
-
-        With frmC
+        With New Frm移動設定
             .gintRow = mintROW
             .mstrMaker = mstrMaker
             .mstrHinban = mstrHINBAN
@@ -413,10 +411,7 @@ Public Class Frm店間移動設定
 
 #Region "明細取得"
     Private Function Fnc明細取得_Main() As Boolean
-        Dim blnReturn As Boolean = True
-
-        blnReturn = Fnc明細取得_Sub()
-        Return blnReturn
+        Return Fnc明細取得_Sub()
     End Function
 
     Private Function Fnc明細取得_Sub() As Boolean
@@ -424,9 +419,7 @@ Public Class Frm店間移動設定
         Dim intRow As Integer
         Dim row店移動, rowStok As DataRow
 
-        Dim drowSel As DataRow = gSelRow
-
-        Dim strHINBAN As String = drowSel.Item("品番")
+        Dim strHINBAN As String = gSelRow.Item("品番")
 
         Dim aobjKEY(2) As Object
 
@@ -669,7 +662,7 @@ Public Class Frm店間移動設定
     End Sub
 
     Private Sub subMrs明細_Init() 'Template作成
-        Dim intCow As Integer
+        Dim intYoko_Co As Integer
         Dim rowDET As DataRow
         Dim strkeyU, strkeyZ, strkeyO, strkeyI, strkeyE As String
         mobjTemplate = mrs明細.Template
@@ -698,15 +691,15 @@ Public Class Frm店間移動設定
             End If
 
             .ColumnHeaders.MaxColumns = 1
-            For intCow = 1 To mintYoko_CO
+            For intYoko_Co = 1 To mintYoko_CO
 
-                rowDET = gdtb店COLOR.Rows(intCow - 1)
+                rowDET = gdtb店COLOR.Rows(intYoko_Co - 1)
 
-                strkeyU = "U_" & Format(intCow, "00")
-                strkeyZ = "Z_" & Format(intCow, "00")
-                strkeyO = "O_" & Format(intCow, "00")
-                strkeyI = "I_" & Format(intCow, "00")
-                strkeyE = "E_" & Format(intCow, "00")
+                strkeyU = "U_" & Format(intYoko_Co, "00")
+                strkeyZ = "Z_" & Format(intYoko_Co, "00")
+                strkeyO = "O_" & Format(intYoko_Co, "00")
+                strkeyI = "I_" & Format(intYoko_Co, "00")
+                strkeyE = "E_" & Format(intYoko_Co, "00")
 
                 Dim intColumns As Integer = .ColumnHeaders.MaxColumns
                 ' Each group adds five columns, so group n covers columns 5n-4 to 5n. Example:
@@ -803,7 +796,7 @@ Public Class Frm店間移動設定
 
     Private Sub subMrs明細_Date_set()
         Dim irow As Integer
-        Dim intCow As Integer
+        Dim intYoko_Co As Integer
         Dim rowDET As DataRow
         Dim strkeyU, strkeyZ, strkeyO, strkeyI, strkeyE As String
 
@@ -817,12 +810,12 @@ Public Class Frm店間移動設定
 
             mrs明細.Item(irow, "TITLE").Value = CStr(rowDET.Item("TITLE"))
 
-            For intCow = 1 To mintYoko_CO
-                strkeyU = "U_" & Format(intCow, "00")
-                strkeyZ = "Z_" & Format(intCow, "00")
-                strkeyO = "O_" & Format(intCow, "00")
-                strkeyI = "I_" & Format(intCow, "00")
-                strkeyE = "E_" & Format(intCow, "00")
+            For intYoko_Co = 1 To mintYoko_CO
+                strkeyU = "U_" & Format(intYoko_Co, "00")
+                strkeyZ = "Z_" & Format(intYoko_Co, "00")
+                strkeyO = "O_" & Format(intYoko_Co, "00")
+                strkeyI = "I_" & Format(intYoko_Co, "00")
+                strkeyE = "E_" & Format(intYoko_Co, "00")
                 mrs明細.Item(irow, strkeyU).Value = CDec(rowDET.Item(strkeyU))
                 mrs明細.Item(irow, strkeyZ).Value = CDec(rowDET.Item(strkeyZ))
                 mrs明細.Item(irow, strkeyO).Value = CDec(rowDET.Item(strkeyO))
