@@ -139,8 +139,7 @@ Public Class Frm在庫確認
           End With
           CntFP.cntsubFP_Disp(F印刷)
           ' The print dialog opens only when the save step returns status 0.
-          Dim intRtn As Integer = subPDF配分確認_Out()
-          If intRtn = 0 Then
+          If subPDF配分確認_Out() = 0 Then
             gintPrintType = 3
             Call frmPrint.ShowDialog()
             frmPrint.Dispose()
@@ -168,9 +167,6 @@ Public Class Frm在庫確認
     Dim w_drTENPO As DataRow
     Dim strHAIBUN As String
     Dim strHAIKIN As String
-    Dim strURI As String
-    Dim strZAI As String
-    Dim strZAIKIN As String
 
     mobjTemplate = mrs在庫.Template
     mobjEditor = mrs在庫.Template.Cells(1, 0).Editor
@@ -193,9 +189,6 @@ Public Class Frm在庫確認
       ' Only stores with NO > 0 get columns. subMrs在庫_Set uses the same filter and key names, so
       ' the two loops must stay in step. For example, NO 5 gives keys HAIBUN005 and HAIKIN005.
       If (CInt(w_drTENPO("NO")) > 0) Then
-        strURI = "URI" & Format(w_drTENPO("NO"), "000")
-        strZAI = "ZAI" & Format(w_drTENPO("NO"), "000")
-        strZAIKIN = "ZAIKIN" & Format(w_drTENPO("NO"), "000")
         strHAIBUN = "HAIBUN" & Format(w_drTENPO("NO"), "000")
         strHAIKIN = "HAIKIN" & Format(w_drTENPO("NO"), "000")
         ' The new store column goes at the current column count, and the count then grows by one.
@@ -245,9 +238,6 @@ Public Class Frm在庫確認
 
     Dim strHAIBUN As String
     Dim strHAIKIN As String
-    Dim strURI As String
-    Dim strZAI As String
-    Dim strZAIKIN As String
 
     ' Adding rows is allowed only while rows i are filled, then turned off again so the user
     ' cannot add records.
@@ -261,9 +251,6 @@ Public Class Frm在庫確認
         w_drTENPO = gdtb店TENPO.Rows(ifs)
         If (CInt(w_drTENPO("NO")) > 0) Then
 
-          strURI = "URI" & Format(w_drTENPO("NO"), "000")
-          strZAI = "ZAI" & Format(w_drTENPO("NO"), "000")
-          strZAIKIN = "ZAIKIN" & Format(w_drTENPO("NO"), "000")
           strHAIBUN = "HAIBUN" & Format(w_drTENPO("NO"), "000")
           strHAIKIN = "HAIKIN" & Format(w_drTENPO("NO"), "000")
 
@@ -285,7 +272,6 @@ Public Class Frm在庫確認
 #Region " 出力処理 "
   Private Function subPDF配分確認_Out() As Integer
     Dim Ret As Integer
-    Dim strWriteFile As String
     Dim strTitle As String
 
     strTitle = "配分確認"
@@ -302,7 +288,6 @@ Public Class Frm在庫確認
     gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
     Call gobjCommDB.pfcCSV_Write_Main()
 
-    strWriteFile = gobjCommDB.mstrCSV_Write_File_Name
     Ret = gobjCommDB.mintCSV_Write_Status
 
     ' Status 0, 1 and 2 each show their own message, and any other value falls back to message 20.

@@ -89,7 +89,7 @@ Public Class Frm移動設定
         Dim intテンポCD As Integer
         Dim intOUT As Integer
         Dim intIN As Integer
-        Dim intZAIKOe As Integer
+        Dim intSA As Integer
 
         Dim strHinban As String
         Dim intColor As Integer
@@ -131,9 +131,9 @@ Public Class Frm移動設定
 
         lblOUT.Text = Format(intOUT, "#,##0")
         lblIN.Text = Format(intIN, "#,##0")
-        intZAIKOe = intIN - intOUT
-        lblSA.Text = Format(intZAIKOe, "#,##0")
-        If intZAIKOe <> 0 Then
+        intSA = intIN - intOUT
+        lblSA.Text = Format(intSA, "#,##0")
+        If intSA <> 0 Then
             lblSA.ForeColor = Color.Red
         Else
             lblSA.ForeColor = Color.Black
@@ -198,10 +198,7 @@ Public Class Frm移動設定
     ''' Confirmation stops unless the difference label is zero.
     ''' </summary>
     Private Sub cmdExec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExec.Click
-        Dim intLINE As Integer
-        intLINE = CInt(lblSA.Text)
-
-        If intLINE <> 0 Then
+        If CInt(lblSA.Text) <> 0 Then
             MsgBox("移動出と移動入に差異があります。" & vbCrLf & vbCrLf _
                    & "移動の確定ができません。")
             Exit Sub
@@ -221,14 +218,13 @@ Public Class Frm移動設定
         Dim col As Integer
         Dim intOUT As Integer
         Dim intIN As Integer
-        Dim intZAIKOe As Integer
+        Dim intSA As Integer
 
         Dim kEY(0) As Object
         Dim MKEY(1) As Object
         Dim colInfo As String
 
         Dim drw As DataRow
-        Dim intテンポCD As Integer
 
         row = e.RowIndex
         col = e.ColumnIndex
@@ -242,8 +238,7 @@ Public Class Frm移動設定
 
             colInfo = dgv移動入力.Columns(col).DataPropertyName
             If colInfo = "OUT" OrElse colInfo = "IN" Then
-                intテンポCD = CInt(dgv移動入力.Rows(row).Cells("TENPO").Value)
-                kEY(0) = intテンポCD
+                kEY(0) = CInt(dgv移動入力.Rows(row).Cells("TENPO").Value)
                 drw = gdtb移動入力.Rows.Find(kEY)
                 If drw Is Nothing Then
                 Else
@@ -271,9 +266,9 @@ Public Class Frm移動設定
 
             lblOUT.Text = Format(intOUT, "#,##0")
             lblIN.Text = Format(intIN, "#,##0")
-            intZAIKOe = intIN - intOUT
-            lblSA.Text = Format(intZAIKOe, "#,##0")
-            If intZAIKOe <> 0 Then
+            intSA = intIN - intOUT
+            lblSA.Text = Format(intSA, "#,##0")
+            If intSA <> 0 Then
                 lblSA.ForeColor = Color.Red
             Else
                 lblSA.ForeColor = Color.Black
