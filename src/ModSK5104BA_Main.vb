@@ -1,5 +1,3 @@
-Imports System.Data.OracleClient
-
 ''' <summary>
 ''' Start of the program and the values, tables and instances that its forms share.
 ''' </summary>

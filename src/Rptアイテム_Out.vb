@@ -44,12 +44,6 @@ Public Class Rptアイテム_Out
 
     Private Sub Rptアイテム_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
 
-        Dim intCnt As Integer = gdtb品番.Columns.Count()             'データセット内の列数を取得
-        Dim intCnt2 As Integer = 0
-        Dim strings As Object() = New Object(0) {}
-        Dim objects As Object() = New Object(0) {}
-
-
         ' mintI runs from 0 to row count - 1, so an empty table ends the report on the first
         ' fetch.
         If mintI > mintDitailMax - 1 Then
@@ -105,8 +99,6 @@ Public Class Rptアイテム_Out
     End Sub
 
     Private Sub subHeader編集()
-        Dim msg(0 To 0) As Object
-
         '印字項目へのセット処理
 
         Me.txtTenpo.Text = gFrmプリント範囲.lbl店舗NmFrom.Text.TrimEnd

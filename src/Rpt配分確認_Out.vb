@@ -547,7 +547,6 @@ Public Class Rpt配分確認_Out
     ''' </summary>
     Private Function Fnc配分部門_Check(ByVal intLine As Integer) As Boolean
         Dim blnRet As Boolean = False
-        blnRet = False
         ' Reset on every call so that a column with no match never carries over the previous
         ' column's code and name.
         intBumonCD = 0
