@@ -1,5 +1,5 @@
 ''' <summary>
-''' J3 F12 分析: gathering, ranking per department and the result list; its checks.
+''' F12 分析: gathering, ranking per department and the result list; its checks.
 ''' </summary>
 Public Class AnalysisTests
 

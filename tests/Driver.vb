@@ -113,7 +113,7 @@ Public Class Driver
         For i As Integer = 0 To clb.Items.Count - 1
             clb.SetItemChecked(i, intCd.Contains(CInt(Left(CStr(clb.Items(i)), 5))))
         Next
-        CType(frm.AcceptButton, Button).PerformClick()
+        frm.AcceptButton.PerformClick()
     End Sub
 
     ''' <summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J6 store-to-store screen, J7 move entry, J8 配分実行, J9 F11 配分確認.
+''' The store-to-store screen, move entry, 配分実行 and F11 配分確認.
 ''' </summary>
 Public Class MoveTests
 

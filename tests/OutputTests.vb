@@ -1,7 +1,7 @@
 Imports System.Text
 
 ''' <summary>
-''' J4 F8 CSV of the result list, J5 print/immediate print/PDF of the list, J10 of the allocation check.
+''' F8 CSV of the result list; print, immediate print and PDF of the list and of the allocation check.
 ''' </summary>
 Public Class OutputTests
 

@@ -1,7 +1,7 @@
 Imports System.Text
 
 ''' <summary>
-''' J11 Shift+F5 設定 behind the administrator password.
+''' Shift+F5 設定 behind the administrator password.
 ''' </summary>
 Public Class SettingsTests
 
@@ -14,7 +14,7 @@ Public Class SettingsTests
          .On(Of Frmプリント範囲)(Sub(f) f.CntFP.cntFkey_Down_Chk(17)) _
          .On(Of FrmPassWord)(Sub(f)
                                  f.Controls.OfType(Of TextBox).First().Text = strPassWord
-                                 CType(f.AcceptButton, Button).PerformClick()
+                                 f.AcceptButton.PerformClick()
                              End Sub)
         If blnStaysOpen Then d.On(Of FrmSK5104BA_設定)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))
         d.On(Of Frmプリント範囲)(Sub(f) f.CntFP.cntFkey_Down_Chk(1))

@@ -1,7 +1,7 @@
 Imports System.Text
 
 ''' <summary>
-''' J1 start, J2 the range dialog, J12 exit.
+''' The start, the range dialog and the exit.
 ''' </summary>
 Public Class StartTests
 
@@ -27,7 +27,7 @@ Public Class StartTests
         For Each strCode In {"42", "4x"}
             d.On(Of Frm担当者入力)(Sub(f)
                                      f.txt担当者.Text = strCode
-                                     CType(f.AcceptButton, Button).PerformClick()
+                                     f.AcceptButton.PerformClick()
                                  End Sub)
         Next
         d.Run()

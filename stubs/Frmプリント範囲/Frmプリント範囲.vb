@@ -120,7 +120,7 @@ Public Class Frmプリント範囲
                                   RaiseEvent Frmプリント範囲_Lost(i)
                               End Sub
         AddHandler txt.TextChanged, Sub() If Not mblnLayout Then RaiseEvent Frmプリント範囲_Txtchg(i)
-        AddHandler txt.KeyPress, Sub(s As Object, e As KeyPressEventArgs) If e.KeyChar = ChrW(13) Then RaiseEvent Frmプリント範囲_TxtIn(i)
+        AddHandler txt.KeyPress, Sub(s As Object, e As KeyPressEventArgs) If e.KeyChar = ControlChars.Cr Then RaiseEvent Frmプリント範囲_TxtIn(i)
         Return txt
     End Function
 

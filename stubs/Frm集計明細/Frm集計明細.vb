@@ -111,7 +111,7 @@ Public Class Frm集計明細
         Dim dicSyohn As New Dictionary(Of String, DataRow)
         Dim hsTana As HashSet(Of String) = Nothing
         Dim lstSrc As New List(Of KeyValuePair(Of Integer, DataRow()))
-        Dim strDate As String = "KAISYA = {0}"
+        Dim strFilter As String = "KAISYA = {0}"
 
         For Each drw As DataRow In DataFile.Rows("SYOHN", "KAISYA = {0}", intKaisya)
             dicSyohn(fncKey(drw("TENPO"), drw("SYOHN"))) = drw
@@ -124,7 +124,7 @@ Public Class Frm集計明細
                 Next
             End If
         End If
-        If gPara基本(1).blnWhereFlag Then strDate &= " AND [DATE] >= {1} AND [DATE] <= {2}"
+        If gPara基本(1).blnWhereFlag Then strFilter &= " AND [DATE] >= {1} AND [DATE] <= {2}"
 
         Dim dtb As New DataTable
         dtb.Columns.Add("GTENPO", GetType(Integer))
@@ -138,11 +138,11 @@ Public Class Frm集計明細
         End If
         If gPara取得(51).blnGetFlag Or gPara取得(25).blnGetFlag Then
             subColumns(dtb, GetType(Decimal), "URIALL_KOSU", "URIALL_DKEI", "URIALL_UKEI", "URIALL_URKEI", "URI_N_UNEBIK")
-            lstSrc.Add(New KeyValuePair(Of Integer, DataRow())(51, DataFile.Rows("URIAGE", strDate, intKaisya, gPara基本(1).lngFrom, gPara基本(1).lngTo)))
+            lstSrc.Add(New KeyValuePair(Of Integer, DataRow())(51, DataFile.Rows("URIAGE", strFilter, intKaisya, gPara基本(1).lngFrom, gPara基本(1).lngTo)))
         End If
         If gPara取得(53).blnGetFlag Then
             subColumns(dtb, GetType(Decimal), "SIRALL_KOSU")
-            lstSrc.Add(New KeyValuePair(Of Integer, DataRow())(53, DataFile.Rows("SIIRE", strDate, intKaisya, gPara基本(1).lngFrom, gPara基本(1).lngTo)))
+            lstSrc.Add(New KeyValuePair(Of Integer, DataRow())(53, DataFile.Rows("SIIRE", strFilter, intKaisya, gPara基本(1).lngFrom, gPara基本(1).lngTo)))
         End If
         gudtOutTable_1 = dtb
         mstrSQL_Where = fncWhere()

@@ -78,7 +78,7 @@ Namespace NnsTextBox
         Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
             MyBase.OnKeyPress(e)
             If e.Handled Then Exit Sub
-            If e.KeyChar = ChrW(13) Then
+            If e.KeyChar = ControlChars.Cr Then
                 e.Handled = True
                 If NnsCheck() And NnsNextFocus Then Parent.SelectNextControl(Me, True, True, True, True)
             ElseIf Not Char.IsControl(e.KeyChar) Then

@@ -53,8 +53,8 @@ Namespace clsCommDB
         ''' Writes the common settings back.
         ''' </summary>
         Public Sub psb共通終了()
-            Using fr1 As New StreamWriter(mstrPATH & mstrIni_File, False, Shift_JIS)
-                serializer.Serialize(fr1, Xml初期設定)
+            Using fw As New StreamWriter(mstrPATH & mstrIni_File, False, Shift_JIS)
+                serializer.Serialize(fw, Xml初期設定)
             End Using
         End Sub
 
