@@ -71,7 +71,7 @@ Public Class FrmSK5104BA_設定
     '****************************
     'Fキーパネル初期表示
     '****************************
-    Call CntFP.cntsubFP_Disp(F終了)
+    Call CntFP.cntsubFP_Disp(1)
 
     'メイン処理開始
     Call sub処理開始()

@@ -66,7 +66,7 @@ Public Class Frm在庫確認
     CntFP.mcntFPcolFColor(FＰＤＦ) = gcolFＰＤＦ
 
 
-    CntFP.cntsubFP_Disp(F終了)
+    CntFP.cntsubFP_Disp(1)
 
     Call subMrs在庫_Init()
     Call subMrs在庫_Set()
@@ -93,7 +93,7 @@ Public Class Frm在庫確認
 
     Me.Cursor = Cursors.WaitCursor
     Select Case e
-      Case F終了 To F終了
+      Case F終了
         Call Me.Close()
 
       Case F印刷
@@ -115,7 +115,7 @@ Public Class Frm在庫確認
             End If
           End With
           ' Refresh draws the message before the modal dialog blocks the UI thread.
-          CntFP.cntsubFP_Disp(F印刷)
+          CntFP.cntsubFP_Disp(5)
           Me.CntFP.Refresh()
           gintPrintType = 2
           Call frmPrint.ShowDialog()
@@ -126,7 +126,7 @@ Public Class Frm在庫確認
               CntFP.mcntFPstrMsg = .mstrMsg_1
             End If
           End With
-          CntFP.cntsubFP_Disp(F印刷)
+          CntFP.cntsubFP_Disp(5)
           CntFP.Refresh()
         End If
 
@@ -137,7 +137,7 @@ Public Class Frm在庫確認
               CntFP.mcntFPstrMsg = .mstrMsg_1
             End If
           End With
-          CntFP.cntsubFP_Disp(F印刷)
+          CntFP.cntsubFP_Disp(5)
           ' The print dialog opens only when the save step returns status 0.
           If subPDF配分確認_Out() = 0 Then
             gintPrintType = 3
@@ -148,7 +148,7 @@ Public Class Frm在庫確認
         Else
           ' With no rows, the message line is cleared instead.
           CntFP.mcntFPstrMsg = ""
-          CntFP.cntsubFP_Disp(F印刷)
+          CntFP.cntsubFP_Disp(5)
         End If
     End Select
     ' The print form of a key that did not show it is released here too.
@@ -297,28 +297,28 @@ Public Class Frm在庫確認
           CntFP.mcntFPstrMsg = .mstrMsg_1
         End If
       End With
-      CntFP.cntsubFP_Disp(F印刷)
+      CntFP.cntsubFP_Disp(5)
     ElseIf Ret = 1 Then
       With gobjCommDB
         If .FncGET_MSG(21, 21) = True Then
           CntFP.mcntFPstrMsg = .mstrMsg_1
         End If
       End With
-      CntFP.cntsubFP_Disp(F印刷)
+      CntFP.cntsubFP_Disp(5)
     ElseIf Ret = 2 Then
       With gobjCommDB
         If .FncGET_MSG(23, 23) = True Then
           CntFP.mcntFPstrMsg = .mstrMsg_1
         End If
       End With
-      CntFP.cntsubFP_Disp(F印刷)
+      CntFP.cntsubFP_Disp(5)
     Else
       With gobjCommDB
         If .FncGET_MSG(20, 20) = True Then
           CntFP.mcntFPstrMsg = .mstrMsg_1
         End If
       End With
-      CntFP.cntsubFP_Disp(F印刷)
+      CntFP.cntsubFP_Disp(5)
     End If
 
     Return Ret

@@ -35,7 +35,7 @@ Public MustInherit Class mFrmRptPrint
         CntFP.mcntFPstrB_NAME(F終了) = "戻る"
         CntFP.mcntFPcolBColor(F終了) = Color.LightCoral
         CntFP.mcntFPcolFColor(F終了) = Color.Black
-        CntFP.cntsubFP_Disp(F終了)
+        CntFP.cntsubFP_Disp(1)
         Me.Refresh()
 
         '印刷SEQ取得、帳票作成
